@@ -1,0 +1,1141 @@
+Imports System.IO
+Imports System.Globalization
+Imports System.Math
+
+Module Module1
+    Public PI As Single = 3.1416
+    Public latitude_deg, altitude As Single
+    Public name_csv As String
+    ''' <summary>
+    ''' Frost probabilities in percent by threshold (1..3), first or last frost (1..2) and class
+    ''' (1..10).
+    ''' </summary>
+    Public xz(3, 20, 20) As Single
+    Public U(100) As Single
+    ''' <summary>
+    ''' Rows for tmin -30..0 °C; columns for 10, 20 and 30 seasons.
+    ''' </summary>
+    Public zrisk(31, 3) As Single
+    Public zdoy(55) As Single
+    Public et0_med(52) As Single
+    Public sd_et0(52) As Single
+    Public pre_week(52, 10) As Single
+    Public tem_med(52) As Single
+    Public sd_tem(52) As Single
+    Public fecha(3, 2, 20) As Date
+    ''' <summary>
+    ''' Index 0 is unused so month numbers index directly; February is always 28.
+    ''' </summary>
+    Public ndm As Integer() = {0, 31, 28, 31, 30, 31, 30, 31, 31, 30, 31, 30, 31}
+    Sub Main()
+
+        Dim doy, tmn, tmx, rd, patm, rs_, eto, zm1, themp_med, cum_dd As Single
+        Dim rm1(90, 366, 20) As Single
+        ' Slots 1..10 of rm1 re-ordered by season day, starting at dlf.
+        Dim rm2(90, 366, 10) As Single
+        Dim pco(90) As Single
+        Dim pcod(90) As Single
+        Dim promedio_dd, promedio_dp, desv_dd, desv_pd As Single
+        Dim et0b(90, 52) As Single
+        Dim promedio(52) As Single
+        Dim desviacion(52) As Single
+        Dim ap, app As Single
+        Dim fdd_med(2, 10) As Single
+        Dim zfff(2, 10) As Single
+        Dim tm_, tm_45, pc90, pc50, asmin, assmin As Single
+        Dim f(3) As Single
+        Dim sdpcd90, cpml90 As Single
+        Dim zfecha(2, 10) As Single
+        Dim tlim_min(3) As Single
+        Dim tlim_max(3) As Single
+        Dim sum_per, sum_dd, desvi_dd, desvi_dp, li, inc, aa1, p_balance, yu, yu2 As Single
+        Dim maxi(100) As Single
+        Dim exe_path, file_in, amo, file_all As String
+        Dim zb, zbb, zo, long_lines, dlf, cont2, zj, zdd, dlf1, zq, z As Integer
+        Dim mesz(2, 10) As Integer
+        Dim anioz(2, 10) As Integer
+        Dim zt, soni, cont, zb1, nclases, zernd, zmm, p, qnv As Integer
+        Dim cont_et0(52) As Integer
+        Dim nrisk As Integer
+        Dim contfdd_doy(52) As Integer
+        Dim yr1, yr2 As Integer
+        Dim zm As Integer
+        Dim rrr(90, 52) As Single
+        Dim rma(90, 12) As Single
+        Dim promedio_doy(52) As Single
+        Dim promedio_doy2(52) As Single
+        Dim tmab(100, 52) As Single
+        Dim longi As Single
+        Dim fecha1 As Date
+        Dim weather_dssat, nomfilein As String
+
+        exe_path = CurDir()
+        file_in = My.Forms.Form1.outfile_climagen
+        file_all = My.Forms.Form1.infile_climagen2
+
+
+        tlim_min(1) = -90 : tlim_max(1) = 0
+        tlim_min(2) = -90 : tlim_max(2) = -2
+        tlim_min(3) = -90 : tlim_max(3) = -4
+
+
+        Dim strf = File.ReadAllText(file_in)
+        Dim lines_ = strf.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
+
+        long_lines = lines_.Length - 1
+        amo = lines_(1)
+        Dim amo_split() As String = amo.Split(",")
+        ' With a trailing newline the last element of the split is empty, so index long_lines - 1
+        ' holds the last record. Index 0 is the header.
+        amo = lines_((long_lines - 1))
+        Dim amo_split2() As String = amo.Split(",")
+
+        Dim fecha_inicia2, fecha_inicia1 As Date
+
+        ' All three date parsers follow this checkbox, so the input must use one format
+        ' throughout.
+        If My.Forms.Form1.date_format_us_cb.Checked = True Then
+            fecha_inicia2 = Date.ParseExact(amo_split2(0), "MM/dd/yyyy", CultureInfo.InvariantCulture)
+            fecha_inicia1 = Date.ParseExact(amo_split(0), "MM/dd/yyyy", CultureInfo.InvariantCulture)
+        Else
+            fecha_inicia2 = Date.ParseExact(amo_split2(0), "dd/MM/yyyy", CultureInfo.InvariantCulture)
+            fecha_inicia1 = Date.ParseExact(amo_split(0), "dd/MM/yyyy", CultureInfo.InvariantCulture)
+
+        End If
+
+        ' Years are stored as offsets from the first record's year, so the first and last lines
+        ' must bound the date range.
+        zbb = fecha_inicia1.Year
+        zb = fecha_inicia2.Year
+        cont = zb - zbb + 1
+        zt = zbb
+        soni = zb
+
+        ' The second line of this file holds latitude, longitude and altitude. Latitude and
+        ' altitude reach ET0_PM_FAO through module fields, so this read must come before the ET0
+        ' loop.
+        Using strd As New StreamReader(file_all)
+            amo = strd.ReadLine()
+            amo = strd.ReadLine()
+            Dim espacio1() As String = amo.Split(",")
+            latitude_deg = Val(espacio1(0))
+            longi = Val(espacio1(1))
+            altitude = Val(espacio1(2))
+        End Using
+
+        Dim nxx As String
+        Dim nxx2 As String
+        ' Str puts a leading space before a positive number, so Str(1995) is " 1995" and
+        ' Substring(3, 2) gives "95".
+        nxx = Trim(Str(zt).Substring(3, 2))
+        nxx2 = Trim(Str(cont))
+
+        Dim fifi As String = GetFileName(file_in)
+        nomfilein = fifi.Substring(0, 4)
+
+        ' Example: input file ABCD..., first year 1995 and 12 years give ABCD9512.WTH, written in
+        ' the current directory.
+        weather_dssat = nomfilein & nxx & nxx2 & ".WTH"
+
+        read_weather_dt(nomfilein, file_in, weather_dssat, latitude_deg, longi)
+
+        Using sr As New StreamReader(file_in)
+            amo = sr.ReadLine()
+            amo = sr.ReadLine()
+
+            Do While Not amo Is Nothing
+                Dim espaciosf() As String = amo.Split(",")
+                long_lines = long_lines + 1
+
+
+                If My.Forms.Form1.date_format_us_cb.Checked = True Then
+                    fecha1 = Date.ParseExact(espaciosf(0), "MM/dd/yyyy", CultureInfo.InvariantCulture)
+                Else
+                    fecha1 = Date.ParseExact(espaciosf(0), "dd/MM/yyyy", CultureInfo.InvariantCulture)
+                End If
+
+                zo = fecha1.Year
+                doy = fecha1.DayOfYear
+
+                ' Year offset starting at 1; rm1 holds at most 90 years.
+                zo = zo - zbb + 1
+                ' rm1 slots: 1 wind (u2), 4 solar radiation, 5 rain, 6 the value passed as e, 7
+                ' tmax, 8 tmin, 10 ET0, 11 mean temperature.
+                rm1(zo, doy, 1) = Val(espaciosf(5))
+                rd = rm1(zo, doy, 1)
+                rm1(zo, doy, 4) = Val(espaciosf(1))
+                rs_ = rm1(zo, doy, 4)
+                rm1(zo, doy, 5) = Val(espaciosf(4))
+                rm1(zo, doy, 6) = Val(espaciosf(6))
+                patm = Val(espaciosf(6))
+                rm1(zo, doy, 7) = Val(espaciosf(2))
+                tmx = rm1(zo, doy, 7)
+                rm1(zo, doy, 8) = Val(espaciosf(3))
+                tmn = rm1(zo, doy, 8)
+
+                ET0_PM_FAO(doy, tmx, tmn, rs_, rd, patm, eto)
+                rm1(zo, doy, 10) = eto
+                rm1(zo, doy, 11) = .5 * (tmx + tmn)
+                amo = sr.ReadLine()
+            Loop
+        End Using
+
+
+        '--------------------------------------
+        'Acumulados semanales de precipitacion, ET0 y temperatura
+        '--------------------------------------
+
+        For z = zbb To zb
+            zo = z - zbb + 1
+            doy = 0
+
+            ' 52 weeks of 7 days cover days 1 to 364; days 365 and 366 enter no weekly value.
+            For j As Integer = 1 To 52 'Recorre semanas
+                zm1 = 0
+                cum_dd = 0
+                themp_med = 0
+                qnv = 0
+
+                For p = 1 To 7   ' por semanas
+
+                    doy = doy + 1
+
+                    cum_dd = cum_dd + rm1(zo, doy, 5)
+
+                    ' Only days with positive ET0 count toward the weekly means, so days never
+                    ' read (left at 0) drop out. Rain is summed over all seven days.
+                    If rm1(zo, doy, 10) > 0 Then
+                        zm1 = zm1 + rm1(zo, doy, 10)
+                        themp_med = themp_med + rm1(zo, doy, 11)
+                        qnv = qnv + 1
+                    End If
+
+                Next
+
+                If qnv > 0 Then
+                    et0b(zo, j) = zm1 / qnv 'promedio 7 días
+                    tmab(zo, j) = themp_med / qnv 'promedio 7 días
+                End If
+
+                rrr(zo, j) = cum_dd
+                cont_et0(j) = 0
+                contfdd_doy(j) = 0
+                promedio(j) = 0
+                desviacion(j) = 0
+                promedio_doy(j) = 0
+                promedio_doy2(j) = 0
+            Next
+        Next
+
+        '--------------------------------------
+        'Precipitacion media mensual
+        '--------------------------------------
+        For z = zbb To zb
+            zo = z - zbb + 1
+            doy = 0
+
+            For zm = 1 To 12
+
+                cum_dd = 0
+
+                For p = 1 To ndm(zm)
+                    doy = doy + 1
+                    cum_dd = cum_dd + rm1(zo, doy, 5)
+                Next
+
+                rma(zo, zm) = cum_dd / ndm(zm)
+
+            Next
+
+        Next
+
+        'Promedio y desviacion estandar de temperatura
+        For z = zbb To zb
+            zo = z - zbb + 1
+
+            For jt As Integer = 1 To 52
+                ' Weeks with a mean at or below 0 °C are skipped along with weeks that had no ET0,
+                ' since both leave tmab at or below 0.
+                If tmab(zo, jt) > 0 Then
+                    contfdd_doy(jt) = contfdd_doy(jt) + 1
+                    promedio_doy(jt) = promedio_doy(jt) + tmab(zo, jt)
+                    promedio_doy2(jt) = promedio_doy2(jt) + (tmab(zo, jt)) ^ 2
+                End If
+
+            Next
+
+        Next
+
+        'Promedio y desviacion estandar de ET0
+        For z = zbb To zb
+            zo = z - zbb + 1
+
+            For jt As Integer = 1 To 52
+                If et0b(zo, jt) > 0 Then
+                    cont_et0(jt) = cont_et0(jt) + 1
+                    promedio(jt) = promedio(jt) + et0b(zo, jt)
+                    desviacion(jt) = desviacion(jt) + (et0b(zo, jt)) ^ 2
+                End If
+
+            Next
+
+        Next
+
+
+        For jt As Integer = 1 To 52
+            et0_med(jt) = promedio(jt) / cont_et0(jt)
+            ' Sample SD from sums: sqrt(mean of squares - mean²) × sqrt(n/(n - 1)). Example: 2 and
+            ' 4 give mean 3 and mean of squares 10, so sqrt(1) × sqrt(2) = 1.41. With fewer than
+            ' two contributing years the result is not a finite number.
+            sd_et0(jt) = Math.Sqrt(desviacion(jt) / cont_et0(jt) - et0_med(jt) ^ 2) * Math.Sqrt(cont_et0(jt) / (cont_et0(jt) - 1))
+            promedio(jt) = 0
+            desviacion(jt) = 0
+
+            tem_med(jt) = promedio_doy(jt) / contfdd_doy(jt)
+            sd_tem(jt) = Math.Sqrt(promedio_doy2(jt) / contfdd_doy(jt) - tem_med(jt) ^ 2) * Math.Sqrt(contfdd_doy(jt) / (contfdd_doy(jt) - 1))
+            promedio(jt) = 0
+            desviacion(jt) = 0
+        Next
+
+        'Precipitacion semanal y deciles
+        cont = zb - zbb + 1
+        For wk As Integer = 1 To 52
+            For zo = 1 To cont
+                U(zo) = rrr(zo, wk)
+            Next
+
+            ' las precips semanales en arreglo U
+
+            Call Selectionsort(U, 1, cont)
+            ' Level p takes the sorted value at Int(p/10 × cont). Example: 20 years give U(2) for
+            ' 10 % and U(18) for 90 %. With fewer than 10 years the 10 % level reads U(0), which
+            ' is never written and stays 0.
+            For p = 1 To 9
+                zj = Int(p / 10 * cont)
+                pre_week(wk, p) = U(zj)
+            Next
+
+        Next
+
+        ' Stops one year early because each season also reads the following year (zo + 1).
+        For z = zbb To zb - 1
+
+            zo = z - zbb + 1
+            ' A season runs from day 235 (23 August in a 365-day year) to day 234 of the next
+            ' year, so a northern winter is not split at New Year. Southern stations start at day
+            ' 55 instead.
+            dlf = 235
+            dlf1 = 234
+
+
+            ' Every year divisible by 4 counts as leap. With cont2 365 the season holds 131 + 234
+            ' = 365 days; with 366 it holds 366.
+            If Int(z / 4) = z / 4 Then
+                cont2 = 366
+
+            Else
+                cont2 = 365
+            End If
+
+            If latitude_deg < 0 Then
+
+                dlf = dlf - 180
+                dlf1 = dlf1 - 180
+
+            End If
+
+
+            zj = 0
+
+            For zdd = dlf To cont2
+                zj = zj + 1
+                For zm = 1 To 10
+                    rm2(zo, zj, zm) = rm1(zo, zdd, zm)
+                Next
+
+            Next
+
+            For zdd = 1 To dlf1
+
+                zj = zj + 1
+                For zm = 1 To 10
+
+                    rm2(zo, zj, zm) = rm1(zo + 1, zdd, zm)
+
+                Next
+            Next
+        Next
+
+        ' Number of complete seasons, one less than the number of calendar years.
+        cont = soni - zt
+
+        For zq = 1 To 3
+
+            Dim fecha_str As String
+
+            For zo = 1 To cont
+
+                z = zo + zt - 1
+
+                pco(zo) = 0
+                pcod(zo) = 0
+
+                If Int(z / 4) = z / 4 Then
+                    cont2 = 366
+
+                Else
+                    cont2 = 365
+
+                End If
+
+                ' pco is the first frost day counted from dlf and pcod the last; 0 means no frost
+                ' that season. tlim_min of -90 leaves only the upper limit, so the thresholds are
+                ' tmin at or below 0, -2 and -4 °C. Days with no record hold 0 and so meet the 0
+                ' °C threshold.
+                For zj = 1 To cont2
+                    tmn = rm2(zo, zj, 8)
+                    If tmn >= tlim_min(zq) And tmn <= tlim_max(zq) Then
+                        pco(zo) = zj
+                        Exit For
+                    End If
+                Next
+
+                For zj = cont2 To 1 Step -1
+                    tmn = rm2(zo, zj, 8)
+                    If tmn > tlim_min(zq) And tmn <= tlim_max(zq) Then
+                        pcod(zo) = zj
+                        Exit For
+                    End If
+                Next
+
+
+                For zj = 1 To cont2
+                    tmn = rm2(zo, zj, 8)
+                    ' maxi starts at 0 and is never reset, so each season stores the smaller of 0
+                    ' and its lowest tmin. The three thresholds rescan the same data and get the
+                    ' same values.
+                    If tmn < maxi(zo) Then
+                        maxi(zo) = tmn 'obtencion de tmin
+                    End If
+
+                Next
+
+
+            Next
+
+
+            ap = 0
+            app = 0
+            sum_per = 0
+            sum_dd = 0
+            desvi_dd = 0
+            desvi_dp = 0
+            yu = 0
+            yu2 = 0
+
+
+            For zo = 1 To cont
+                ' Only seasons with a frost enter the date statistics, so ap and app are always
+                ' equal. The minimum-temperature sums use every season.
+                If pco(zo) <> 0 Then
+                    ap = ap + 1
+                    sum_per = sum_per + pco(zo)
+                    desvi_dd = desvi_dd + pco(zo) ^ 2
+                    app = app + 1
+                    sum_dd = sum_dd + pcod(zo)
+                    desvi_dp = desvi_dp + pcod(zo) ^ 2
+                End If
+                yu = yu + maxi(zo)
+                yu2 = yu2 + maxi(zo) ^ 2
+            Next
+
+            'Promedio y desviacion estandar de la temperatura minima
+            asmin = yu / cont
+            assmin = Math.Sqrt(yu2 / cont - asmin ^ 2) * Math.Sqrt(cont / (cont - 1))
+
+            ' At least two frost seasons are needed for a spread; otherwise all probabilities are
+            ' set to 0.
+            If ap > 1 Then
+                promedio_dd = sum_per / ap  'dia juliano de inicio
+                ' Unlike the weekly statistics, these SDs are not corrected by n/(n - 1).
+                desv_dd = Math.Sqrt(CSng(desvi_dd / ap - promedio_dd ^ 2))
+
+                promedio_dp = sum_dd / app  'dia juliano de fin
+                desv_pd = Math.Sqrt(CSng(desvi_dp / app - promedio_dp ^ 2))
+
+                nclases = 10
+
+                For zb1 = 1 To 2
+                    'Paso 1: media de la fecha y su desviación estándar
+                    If zb1 = 1 Then
+                        tm_ = promedio_dd
+                        tm_45 = desv_dd
+                    Else
+                        tm_ = promedio_dp
+                        tm_45 = desv_pd
+                    End If
+                    'Paso 2: Seleccion de intervalo
+                    li = tm_ - 2 * tm_45
+                    Dim ls As Single = tm_ + 2 * tm_45
+                    inc = (ls - li) / nclases
+
+                    zj = 0
+                    ' A Single step can reach ls after rounding and run an eleventh pass; the zj
+                    ' check keeps only ten classes.
+                    For zorro As Single = li To ls Step inc
+                        zj = zj + 1
+
+                        If zj <= nclases Then
+                            ' normal_01 returns the standard normal CDF, so aa1 is the share of
+                            ' frosted seasons whose date falls before this class centre.
+                            Call normal_01((zorro + inc / 2 - tm_) / tm_45, aa1)
+
+                            ' Adding dlf turns a season position back into a day of year. Past 365
+                            ' it wraps and anioz marks the following year. Example with dlf 235:
+                            ' centre 150 gives 385, i.e. day 20 of the next year.
+                            zernd = Int(zorro + inc / 2 + dlf)
+
+                            If zernd > 365 Then
+                                zernd = zernd - 365
+                                anioz(zb1, zj) = 1
+                            End If
+                            zfff(zb1, zj) = zernd
+
+                            doy = zernd
+
+                            diames(doy, zdd, zmm)
+                            mesz(zb1, zj) = zmm
+                            zfecha(zb1, zj) = zdd
+                            ' For the first frost the probability is that it has already occurred
+                            ' by the date; for the last frost it is that frost still occurs after
+                            ' it.
+                            If zb1 = 1 Then
+                                p_balance = aa1
+                            Else
+                                p_balance = 1 - aa1
+                            End If
+
+
+                            ' Scaled by the share of seasons with any frost. Example: 15 of 20
+                            ' seasons frosted and aa1 = 0.5 give 37.5 %.
+                            fdd_med(zb1, zj) = p_balance * ap / cont * 100
+
+                        End If
+                    Next zorro
+                Next
+
+                pc90 = promedio_dd + 233
+                If pc90 > 365 Then
+                    pc90 = pc90 - 365
+                End If
+
+                pc50 = promedio_dp + 233
+                If pc50 > 365 Then
+                    pc50 = pc50 - 365
+                End If
+
+                doy = pc90
+                diames(doy, zdd, zmm)
+
+                doy = pc50
+                diames(doy, zdd, zmm)
+
+            Else
+
+                pc90 = 0
+                desv_dd = 0
+                pc50 = 0
+                desv_pd = 0
+
+                For zb1 = 1 To 2
+                    For zj = 1 To 10
+                        zfff(zb1, zj) = 0
+                        fdd_med(zb1, zj) = 0
+                    Next
+                Next zb1
+            End If
+
+            For zj = 1 To 10
+                yr1 = 2000 + anioz(1, zj)
+                yr2 = 2000 + anioz(2, zj)
+                xz(zq, 1, zj) = Val(Str(fdd_med(1, zj)))
+                xz(zq, 2, zj) = Val(Str(fdd_med(2, zj)))
+                If mesz(1, zj) <> 0 And Not zfecha(1, zj) = 0 Then
+                    fecha_str = Trim(Str(mesz(1, zj))) + "/" + Trim(Str(zfecha(1, zj))) + "/" + Str(yr1)
+                    fecha(zq, 1, zj) = Date.Parse(fecha_str, CultureInfo.InvariantCulture)
+                    If mesz(2, zj) <> 0 And Not zfecha(2, zj) = 0 Then
+                        fecha_str = Trim(Str(mesz(2, zj))) + "/" + Trim(Str(zfecha(2, zj))) + "/" + Str(yr2)
+                        fecha(zq, 2, zj) = Date.Parse(fecha_str, CultureInfo.InvariantCulture)
+                    End If
+                End If
+            Next
+
+        Next
+
+        ' Moment fit of a Gumbel law for minima: scale = SD / 1.283 (about pi / sqrt 6) and
+        ' location = mean + 0.577 × scale, where 0.577 is Euler's constant. Example: mean -6 and
+        ' SD 2.566 give scale 2 and location -4.85.
+        sdpcd90 = assmin / 1.283
+        cpml90 = asmin + 0.577 * sdpcd90
+
+        nrisk = 0
+        For tmn = -30 To 0
+            p = 0
+            nrisk = nrisk + 1
+            For pcam As Integer = 10 To 30 Step 10
+                p = p + 1
+
+                ' Gumbel law for annual minima: exp(-exp((t - cpml90) / sdpcd90)) is the chance
+                ' that one season stays above t. Raising it to pcam and subtracting from 1 gives
+                ' the chance that at least one of pcam seasons (10, 20 or 30) falls to t or below.
+                f(p) = 1 - (Math.Exp(-Math.Exp((tmn - cpml90) / sdpcd90))) ^ pcam
+
+                zrisk(nrisk, p) = f(p)
+            Next pcam
+        Next
+
+        For dpt1 As Integer = 1 To 52
+            ' Central day of each 7-day week: 4, 11, ..., 361.
+            doy = 4 + (dpt1 - 1) * 7
+            zdoy(dpt1) = doy
+        Next
+
+        name_csv = exe_path + "\" + My.Forms.Form1.selected_station
+        copy_csv(name_csv)
+
+    End Sub
+
+    Sub copy_csv(ByVal name_csv As String)
+        Dim cont33, zdoy2 As Integer
+
+        Using sv As New StreamWriter(name_csv + "_frostout.csv")
+            sv.WriteLine(My.Forms.Form1.vs(41))
+            sv.WriteLine("")
+            sv.WriteLine(My.Forms.Form1.vs(36))
+            sv.WriteLine(My.Forms.Form1.vs(37))
+            sv.WriteLine(My.Forms.Form1.vs(38))
+            For cont33 = 1 To 10
+
+                ' Ten rows, one per class. Each threshold gives the first-frost date and percent,
+                ' then the last-frost date and percent.
+                sv.WriteLine(fecha(1, 1, cont33) + "," + Str(Math.Round(xz(1, 1, cont33))) + "," + fecha(1, 2, cont33) + "," + Str(Math.Round(xz(1, 2, cont33))) + "," + fecha(2, 1, cont33) + "," + Str(Math.Round(xz(2, 1, cont33))) + "," + fecha(2, 2, cont33) + "," + Str(Math.Round(xz(2, 2, cont33))) + "," + fecha(3, 1, cont33) + "," + Str(Math.Round(xz(3, 1, cont33))) + "," + fecha(3, 2, cont33) + "," + Str(Math.Round(xz(3, 2, cont33))))
+
+            Next
+        End Using
+
+
+        Using sp As New StreamWriter(name_csv + "_tmin_abs.csv")
+            sp.WriteLine(My.Forms.Form1.vs(39))
+            sp.WriteLine("")
+            sp.WriteLine("Tmin, 10, 20, 30")
+
+            For cont33 = 1 To 31
+                ' Row labels run from -30 to 0 °C, matching the loop that filled zrisk.
+                sp.WriteLine(Str(-31 + cont33) + "," + Str(Math.Round(zrisk(cont33, 1) * 100)) + "," + Str(Math.Round(zrisk(cont33, 2) * 100)) + "," + Str(Math.Round(zrisk(cont33, 3) * 100)))
+            Next
+        End Using
+
+        Using se As New StreamWriter(name_csv + "_et0.csv")
+            se.WriteLine("DOY, ETo avg (mm/d), ETo SD (mm/d)")
+            For cont33 = 1 To 52
+
+                zdoy2 = 4 + (cont33 - 1) * 7
+                se.WriteLine(Str(zdoy2) + "," + Str(Math.Round(et0_med(cont33), 2)) + "," + Str(Math.Round(sd_et0(cont33), 2)))
+            Next
+        End Using
+
+        Using st As New StreamWriter(name_csv + "_pre_week.csv")
+            st.WriteLine(My.Forms.Form1.vs(40))
+            st.WriteLine("")
+            st.WriteLine("DOY, 10%,20%,30%,40%,50%,60%,70%,80%,90%")
+
+            For cont33 = 1 To 52
+                zdoy2 = 4 + (cont33 - 1) * 7
+                st.WriteLine(Str(zdoy2) + "," + Str(Math.Round(pre_week(cont33, 1))) + "," + Str(Math.Round(pre_week(cont33, 2))) + "," + Str(Math.Round(pre_week(cont33, 3))) + "," + Str(Math.Round(pre_week(cont33, 4))) + "," + Str(Math.Round(pre_week(cont33, 5))) + "," + Str(Math.Round(pre_week(cont33, 6))) + "," + Str(Math.Round(pre_week(cont33, 7))) + "," + Str(Math.Round(pre_week(cont33, 8))) + "," + Str(Math.Round(pre_week(cont33, 9))))
+            Next
+        End Using
+
+
+        Using st As New StreamWriter(name_csv + "_t_avg.csv")
+            st.WriteLine("DOY, T avg (C), T SD (C)")
+            For cont33 = 1 To 52
+                zdoy2 = 4 + (cont33 - 1) * 7
+                st.WriteLine(Str(zdoy2) + "," + Str(Math.Round(tem_med(cont33), 2)) + "," + Str(Math.Round(sd_tem(cont33), 2)))
+            Next
+        End Using
+
+    End Sub
+
+    ''' <summary>
+    ''' Returns FDD = P(Z ≤ XV) for a standard normal Z, from a polynomial approximation of the
+    ''' upper tail. Example: XV 0 gives 0.5.
+    ''' </summary>
+    Sub normal_01(ByVal XV As Single, ByRef FDD As Single)
+        Dim u1, u2, u3, u4, u5, u6, t, p, z As Single
+
+        u1 = 0.31938154
+        u2 = -0.35656378
+        u3 = 1.7814779
+        u4 = -1.8212559
+        u5 = 1.3302745
+        u6 = 0.2316419
+        t = 1 / (1 + u6 * Math.Abs(XV))
+        z = 1 / (Math.Sqrt(2 * 3.1416)) * Math.Exp(-XV ^ 2 / 2)
+        p = (u1 * t + u2 * t ^ 2 + u3 * t ^ 3 + u4 * t ^ 4 + u5 * t ^ 5) * z
+
+        ' The polynomial gives the upper tail for |XV|; reflecting it for negative XV keeps FDD
+        ' increasing with XV.
+        If XV < 0 Then
+            p = 1 - p
+        End If
+
+        FDD = 1 - p
+
+    End Sub
+
+    ''' <summary>
+    ''' Returns z with upper-tail probability qv, so qv 0.5 gives about 0 and a small qv gives a
+    ''' positive z. qv must lie strictly between 0 and 1 for the logarithm to be finite.
+    ''' </summary>
+    Function invnormal(ByVal qv As Single)
+
+        Dim cc0, cc1, cc2, dd1, dd2, dd3 As Single
+        Dim zz, t As Single
+
+        cc0 = 2.515517
+        cc1 = 0.802853
+        cc2 = 0.010328
+        dd1 = 1.432788
+        dd2 = 0.189269
+        dd3 = 0.001308
+        If qv <= 0.5 Then
+            t = Math.Sqrt(Math.Log(1 / qv ^ 2))
+        Else
+            t = Math.Sqrt(Math.Log(1 / (1 - qv) ^ 2))
+        End If
+        zz = t - ((cc0 + cc1 * t + cc2 * t ^ 2) / (1 + dd1 * t + dd2 * t ^ 2 + dd3 * t ^ 3))
+        If qv > 0.5 Then
+            zz = -zz
+        End If
+
+
+        invnormal = zz
+
+    End Function
+
+    ''' <summary>
+    ''' Example: DOY 60 gives 1 March. February always has 28 days here. A DOY above 365 never
+    ''' matches; the loops run out and leave MES 13 and DIA 32.
+    ''' </summary>
+    Sub diames(ByVal DOY As Integer, ByRef DIA As Integer, ByRef MES As Integer)
+        'Retorna el día (DIA) y mes (MES) de un determinado día Juliano (DOY)
+        '------------------------------------------------------------
+
+        Dim MesNum, cont, contmes As Integer
+
+
+        ' Day 0 is read as 1 January.
+        If DOY = 0 Then
+            DOY = 1
+        End If
+
+        cont = 0
+        For MesNum = 1 To 12
+
+            For contmes = 1 To ndm(MesNum)
+                cont = cont + 1
+                If DOY = cont Then
+                    GoTo 30
+                End If
+
+            Next
+        Next
+
+30:     MES = MesNum
+        DIA = contmes
+
+    End Sub
+
+
+    ''' <summary>
+    ''' tx and tn are in °C, rs in MJ/m2 per day as returned by RS_EXTRA, and e in kPa, subtracted
+    ''' from es. Uses the module's latitude_deg and altitude.
+    ''' </summary>
+    Sub ET0_PM_FAO(ByVal DOY As Integer, ByVal tx As Single, ByVal tn As Single, _
+                                ByVal rs As Single, ByVal u2 As Single, ByVal e As Single, ByRef et0_pm As Single)
+        'Calcula la evapotranspiración de referencia diaria ET0 (mm/dia) mediante
+        'la ecuación de Penman-Monteith de la FAO. Ver el documento 56 de la FAO
+        '--------------------------------------------
+        Dim Tmed, FC, CGHS, pa, LH As Single
+
+        Dim Vpd, BW, BT, BL As Single
+
+        'Cloudiness fraction
+        FC = (rs / RS_EXTRA(latitude_deg, DOY) - 0.25) / 0.5
+        'Limit values to 0-1
+        FC = Max(FC, 0)
+        ' With the line above, FC is clamped to 0..1; a ratio of 0.25 maps to 0 and 0.75 to 1.
+        FC = Min(FC, 1)
+        Tmed = 0.5 * (tx + tn)
+        Vpd = 0.5 * (es(tx) + es(tn)) - e
+        LH = 2.5 - 0.002361 * Tmed 'Calor latente de vaporizacion (MJ/kg)
+
+        ' Linear pressure drop with height, in kPa.
+        pa = 101.3 - 0.0115 * altitude 'Atmospheric pressure
+        CGHS = 0.000646 * (1 + 0.000946 * Tmed) * pa 'Constante psicrométrica (kPa/°C)
+        '--------------------
+        'Net long wave radiation
+        '--------------------
+        BL = 0.00000000245 * ((273 + tx) ^ 4 + (273 + tn) ^ 4)  'El día y la noche
+        '----------------------
+        'Net radiation over the crop
+        '----------------------
+        BW = 0.34 - 0.14 * e ^ 0.5
+        ' Rescaled to 0.1..1. Example: rs/Ra 0.5 gives FC 0.5, then 0.55.
+        FC = 0.9 * FC + 0.1
+        ' 0.77 is the unreflected share (albedo 0.23). BL averages the Stefan–Boltzmann terms of
+        ' tx and tn, since 2.45e-9 is half of 4.903e-9 MJ/K⁴/m²/day.
+        BT = 0.77 * rs - BL * BW * FC
+        et0_pm = (delta(Tmed) * BT + 0.5 * Vpd * u2) / (delta(Tmed) + CGHS * (1 + 0.332 * u2)) / LH
+
+
+    End Sub
+
+
+    ''' <summary>
+    ''' Integrates irradiance over 48 half-hour steps; only steps with the sun above the horizon
+    ''' count.
+    ''' </summary>
+    Function RS_EXTRA(ByVal latitude_deg As Single, ByVal day As Integer) As Single
+        'Returns: Extraterrestrial Radiation, in MJ/m2 dia, to the indicated day
+        '------------------------------------------------------------------------
+        Dim DX, lat_rad, angle_sol, declinacion, Ra_kj, Ra_wh, omega, i As Single
+        Dim ang_ex_day, tan_man As Single
+
+        'Parameters: latitude (grados decimales), dia (1 a 365)
+        DX = 0.5 '1/2 hora, (desplazamiento).
+        declinacion = declination(latitude_deg, day) 'declinación solar
+        lat_rad = latitude_deg * PI / 180 ' En radianes
+        Ra_wh = 0
+        ang_ex_day = 360.0 * day * PI / (365 * 180)
+
+        For i = (DX / 2) To (24 - DX / 2) Step DX
+
+            ' Hour angle at the end of each step, 15° per hour from solar noon. Example: i 11.75
+            ' gives 0.
+            omega = (i + DX / 2.0 - 12) * 15 * PI / 180 'En radianes.
+            '-----------
+            'ángulo_solar
+            '-----------
+            angle_sol = Sin(lat_rad) * Sin(declinacion) + Cos(lat_rad) * Cos(declinacion) * Cos(omega)
+            ' angle_sol is the cosine of the zenith angle. atan of sqrt(1 - s²)/s gives the zenith
+            ' angle when s > 0 and a negative value below the horizon, which the test drops.
+            tan_man = CSng(Sqrt(1 - angle_sol ^ 2)) / angle_sol
+            tan_man = Atan(tan_man)
+
+            If tan_man > 0 Then
+
+                '------------
+                'Extraterrestrial Radiation.
+                '------------
+                Ra_kj = 1370 * (1 + 0.033 * Cos(ang_ex_day)) * Cos(tan_man)
+                ' Irradiance in W/m2 times 1800 s adds J/m2 for the step; the division below gives
+                ' MJ/m2.
+                Ra_wh = Ra_wh + Ra_kj * 3600.0 * DX 'Wh/m2.
+            End If
+        Next
+        RS_EXTRA = Ra_wh / 1000000.0
+
+
+    End Function
+
+    Function declination(ByVal latitude_deg As Single, ByVal day As Integer) As Single
+
+        'Returns the solar declination to the indicated day.
+        'ANGLE IN RADIANS.
+        'EQUATION 24, FAO in radians
+        Dim B, Dfourier1, Dfourier2 As Single
+        B = ((2 * PI) * (day - 1)) / 365
+        Dfourier1 = 2 * B 'Angle in radians 
+        Dfourier2 = 3 * B 'Angle in radians 
+        'EQUATION 24, FAO
+        declination = 0.006918 - 0.399912 * Cos(B) + 0.070257 * Sin(B) - 0.006758 * Cos(Dfourier1) + 0.000907 * Sin(Dfourier1) - 0.002697 * Cos(Dfourier2) + 0.00148 * Sin(Dfourier2)
+
+    End Function
+
+    Function Min(ByVal ZZ1 As Single, ByVal ZZ2 As Single) As Single
+        'Retorna el menor de dos valores suministrados
+        '-----------------------------
+        If ZZ1 < ZZ2 Then
+            Min = ZZ1
+        Else
+            Min = ZZ2
+        End If
+
+    End Function
+
+    Function Max(ByVal ZZ1 As Single, ByVal ZZ2 As Single) As Single
+        'Retorna el mayor de dos valores suministrados
+        '----------------------------------------------
+
+        If ZZ1 < ZZ2 Then
+            Max = ZZ2
+        Else
+            Max = ZZ1
+        End If
+
+    End Function
+
+    ''' <summary>
+    ''' Polynomial in °C giving Pa, divided by 1000. Example: es(0) = 0.617 kPa and es(20) = 2.34
+    ''' kPa.
+    ''' </summary>
+    Function es(ByVal ta As Single) As Single
+        'Presion de saturacion de vapor, en kPa
+        '-------------------------------------
+        Dim a0 As Single = 617.4
+        Dim a1 As Single = 42.22
+        Dim a2 As Single = 1.675
+        Dim a3 As Single = 0.01408
+        Dim a4 As Single = 0.0005818
+
+        es = (a0 + a1 * ta + a2 * ta ^ 2 + a3 * ta ^ 3 + a4 * ta ^ 4) / 1000
+
+
+    End Function
+
+    ''' <summary>
+    ''' Term-by-term derivative of the es polynomial in kPa/°C; its coefficients must stay equal to
+    ''' those in es.
+    ''' </summary>
+    Function delta(ByVal ta As Single) As Single
+        'Calcula la pendiente de la curva presión de saturación de vapor - temperatura del aire
+        Dim a1 As Single = 42.22
+        Dim a2 As Single = 1.675
+        Dim a3 As Single = 0.01408
+        Dim a4 As Single = 0.0005818
+
+        delta = (a1 + 2 * a2 * ta + 3 * a3 * ta ^ 2 + 4 * a4 * ta ^ 3) / 1000
+
+    End Function
+
+
+    ''' <summary>
+    ''' Sorts list(MIN) to list(max) ascending. The array is passed ByVal, but that copies only the
+    ''' reference, so the caller's array is sorted.
+    ''' </summary>
+    Sub Selectionsort(ByVal list() As Single, ByVal MIN As Integer, ByVal max As Integer)
+        'Algoritmo de ordenamiento de selección
+        ' ---------------------------------
+
+        Dim values As Single
+        Dim x As Integer
+
+
+        For i As Integer = MIN To max - 1
+            values = list(i)
+            x = i
+
+            For j As Integer = i + 1 To max
+                If list(j) < values Then
+                    values = list(j)
+                    x = j
+                End If
+            Next
+
+            list(x) = list(i)
+            list(i) = values
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Writes a DSSAT weather file: a site line, then one fixed-width line per input record in
+    ''' input order.
+    ''' </summary>
+    Sub read_weather_dt(ByVal name_loc As String, ByVal weather_file As String, ByVal weather_dssat As String, ByVal lat As Single, ByVal longi As Single)
+        Dim buff_dia, dia_year_str As String
+        Dim year_, dia_year As Integer
+        'dia_v stores parsed values of climate
+        Dim dia_v(6) As Single
+        Dim cont_day As Integer
+        Dim llfecha As Date
+        Dim arr_fecha_input(90000) As Date
+
+
+        Using st As New StreamReader(weather_file)
+            Using sw As New StreamWriter(weather_dssat)
+
+                '----------------------- header DSSAT file
+                sw.WriteLine("$WEATHER DATA : " + name_loc)
+                sw.WriteLine("")
+
+
+                sw.WriteLine("@ INSI      LAT     LONG  ELEV   TAV   AMP REFHT WNDHT")
+                Dim lat_str As String = lat.ToString("00.000")
+                Dim long_str As String = longi.ToString("0.000")
+
+                Dim spc1 As String
+                Dim spc2 As String
+
+                If lat_str.Length = 5 Then
+                    spc1 = "    "
+                ElseIf lat_str.Length = 6 Then
+                    spc1 = "   "
+                ElseIf lat_str.Length = 7 Then
+                    spc1 = "  "
+
+                End If
+
+                If long_str.Length = 5 Then
+                    spc2 = "    "
+                ElseIf long_str.Length = 6 Then
+                    spc2 = "   "
+                ElseIf long_str.Length = 7 Then
+                    spc2 = "  "
+
+                End If
+
+
+                ' name_loc has four characters and the padding right-aligns latitude and
+                ' longitude. A longitude of 8 characters such as -123.456 matches no branch; spc2
+                ' stays Nothing and adds nothing.
+                sw.WriteLine("  " + name_loc + spc1 + lat_str + spc2 + long_str + " -99.0 -99.0 -99.0 -99.0 -99.0")
+
+                sw.WriteLine("@  DATE  SRAD  TMAX  TMIN  RAIN  DEWP  WIND")
+
+                Dim linea As String
+
+                linea = st.ReadLine()
+                linea = st.ReadLine()
+                Do While Not linea Is Nothing
+
+
+                    Dim espacios() As String = linea.Split(",")
+
+                    cont_day = cont_day + 1
+                    If My.Forms.Form1.date_format_us_cb.Checked = True Then
+                        llfecha = Date.ParseExact(Trim(espacios(0)), "MM/dd/yyyy", CultureInfo.InvariantCulture)
+                    Else
+                        llfecha = Date.ParseExact(Trim(espacios(0)), "dd/MM/yyyy", CultureInfo.InvariantCulture)
+                    End If
+
+                    arr_fecha_input(cont_day) = llfecha
+                    For k As Integer = 1 To 6
+                        dia_v(k) = Val(espacios(k))
+                    Next
+                    linea = st.ReadLine()
+                    year_ = llfecha.Year
+                    dia_year = llfecha.DayOfYear
+
+                    ' Day of year padded to three digits, so 5 January 1995 becomes 1995005.
+                    buff_dia = Trim(Str(dia_year))
+                    If Len(buff_dia) = 3 Then
+                        dia_year_str = Trim(Str(dia_year))
+                    ElseIf Len(buff_dia) = 2 Then
+                        dia_year_str = "0" + buff_dia
+                    Else
+                        dia_year_str = "00" + buff_dia
+                    End If
+
+                    Dim srad, tmax, rain, tmin, wind As String
+                    Dim a_space As String
+
+                    Dim tmax_, tmin_, rain_, srad_, wind_ As String
+                    srad = Trim(Str(Math.Round(dia_v(1), 1)))
+
+                    If dia_v(1) >= 10 Then
+                        srad_ = dia_v(1).ToString("00.0", CultureInfo.InvariantCulture)
+                    Else
+                        srad_ = dia_v(1).ToString("0.0", CultureInfo.InvariantCulture)
+
+                    End If
+                    If dia_v(5) >= 10 Then
+                        wind_ = dia_v(5).ToString("00.0", CultureInfo.InvariantCulture)
+                    Else
+                        wind_ = dia_v(5).ToString("0.0", CultureInfo.InvariantCulture)
+                    End If
+                    If dia_v(2) >= 10 Then
+                        tmax_ = dia_v(2).ToString("00.0", CultureInfo.InvariantCulture)
+                    ElseIf dia_v(2) >= 0 Then
+                        tmax_ = dia_v(2).ToString("0.0", CultureInfo.InvariantCulture)
+                    ElseIf dia_v(2) <= -10 Then
+                        tmax_ = dia_v(2).ToString("00.0", CultureInfo.InvariantCulture)
+                    Else
+                        tmax_ = dia_v(2).ToString("0.0", CultureInfo.InvariantCulture)
+                    End If
+
+                    If dia_v(3) >= 10 Then
+                        tmin_ = dia_v(3).ToString("00.0", CultureInfo.InvariantCulture)
+                    ElseIf dia_v(3) >= 0 Then
+                        tmin_ = dia_v(3).ToString("0.0", CultureInfo.InvariantCulture)
+                    ElseIf dia_v(3) <= -10 Then
+                        tmin_ = dia_v(3).ToString("00.0", CultureInfo.InvariantCulture)
+                    Else
+                        tmin_ = dia_v(3).ToString("0.0", CultureInfo.InvariantCulture)
+                    End If
+
+                    If dia_v(4) >= 100 Then
+                        rain_ = dia_v(4).ToString("000.0", CultureInfo.InvariantCulture)
+                    ElseIf dia_v(4) >= 10 Then
+                        rain_ = dia_v(4).ToString("00.0", CultureInfo.InvariantCulture)
+                    Else
+                        rain_ = dia_v(4).ToString("0.0", CultureInfo.InvariantCulture)
+                    End If
+
+                    ' Pads srad, tmax, tmin and rain to six characters each. Example: 9.5 gets
+                    ' three spaces and -12.3 one.
+                    a_space = "   "
+                    If srad_.Length = 4 Then
+                        srad = "  "
+                    Else
+                        srad = "   "
+                    End If
+
+                    If wind_.Length = 4 Then
+                        wind = "  "
+                    Else
+                        wind = "   "
+                    End If
+                    If tmax_.Length = 5 Then
+                        tmax = " "
+                    ElseIf tmax_.Length = 4 Then
+                        tmax = "  "
+                    Else
+                        tmax = "   "
+                    End If
+                    If tmin_.Length = 5 Then
+                        tmin = " "
+                    ElseIf tmin_.Length = 4 Then
+                        tmin = "  "
+                    Else
+                        tmin = "   "
+                    End If
+
+                    If rain_.Length = 5 Then
+                        rain = " "
+                    ElseIf rain_.Length = 4 Then
+                        rain = "  "
+                    Else
+                        rain = "   "
+                    End If
+
+                    Dim tt As String
+                    tt = dia_v(6).ToString("0.0", CultureInfo.InvariantCulture)
+
+                    ' DEWP takes dia_v(6) and WIND dia_v(5), matching the header order.
+                    sw.WriteLine(Trim(Str(year_)) + dia_year_str + srad + srad_ + tmax + tmax_ + tmin + tmin_ + rain + rain_ + a_space + tt + wind + wind_)
+
+
+                Loop
+            End Using
+        End Using
+
+    End Sub
+    Private Function GetFileName(path As String) As String
+
+        Return System.IO.Path.GetFileName(path)
+
+    End Function
+
+
+End Module
