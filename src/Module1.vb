@@ -498,6 +498,8 @@ Module Module1
                             If zernd > 365 Then
                                 zernd = zernd - 365
                                 anioz(zb1, zj) = 1
+                            Else
+                                anioz(zb1, zj) = 0
                             End If
                             zfff(zb1, zj) = zernd
 
