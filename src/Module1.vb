@@ -159,15 +159,15 @@ Module Module1
 
                 ' Year offset starting at 1; rm1 holds at most 90 years.
                 zo = zo - zbb + 1
-                ' rm1 slots: 1 wind (u2), 4 solar radiation, 5 rain, 6 the value passed as e, 7
-                ' tmax, 8 tmin, 10 ET0, 11 mean temperature.
+                ' rm1 slots: 1 wind (u2), 4 solar radiation, 5 rain, 6 dewpoint (°C), 7 tmax, 8
+                ' tmin, 10 ET0, 11 mean temperature. ET0 takes the vapour pressure at the dewpoint.
                 rm1(zo, doy, 1) = Val(espaciosf(5))
                 rd = rm1(zo, doy, 1)
                 rm1(zo, doy, 4) = Val(espaciosf(1))
                 rs_ = rm1(zo, doy, 4)
                 rm1(zo, doy, 5) = Val(espaciosf(4))
                 rm1(zo, doy, 6) = Val(espaciosf(6))
-                patm = Val(espaciosf(6))
+                patm = es(Val(espaciosf(6)))
                 rm1(zo, doy, 7) = Val(espaciosf(2))
                 tmx = rm1(zo, doy, 7)
                 rm1(zo, doy, 8) = Val(espaciosf(3))
@@ -254,9 +254,8 @@ Module Module1
             zo = z - zbb + 1
 
             For jt As Integer = 1 To 52
-                ' Weeks with a mean at or below 0 °C are skipped along with weeks that had no ET0,
-                ' since both leave tmab at or below 0.
-                If tmab(zo, jt) > 0 Then
+                ' Weeks that had no day with positive ET0 are skipped, as for the ET0 statistics.
+                If et0b(zo, jt) > 0 Then
                     contfdd_doy(jt) = contfdd_doy(jt) + 1
                     promedio_doy(jt) = promedio_doy(jt) + tmab(zo, jt)
                     promedio_doy2(jt) = promedio_doy2(jt) + (tmab(zo, jt)) ^ 2
@@ -453,9 +452,9 @@ Module Module1
             asmin = yu / cont
             assmin = Math.Sqrt(yu2 / cont - asmin ^ 2) * Math.Sqrt(cont / (cont - 1))
 
-            ' At least two frost seasons are needed for a spread; otherwise all probabilities are
-            ' set to 0.
-            If ap > 1 Then
+            ' At least two frost seasons, not all on the same first or last day, are needed for a
+            ' spread; otherwise all probabilities are set to 0 and no dates are given.
+            If ap > 1 AndAlso desvi_dd / ap - (sum_per / ap) ^ 2 > 0 AndAlso desvi_dp / app - (sum_dd / app) ^ 2 > 0 Then
                 promedio_dd = sum_per / ap  'dia juliano de inicio
                 ' Unlike the weekly statistics, these SDs are not corrected by n/(n - 1).
                 desv_dd = Math.Sqrt(CSng(desvi_dd / ap - promedio_dd ^ 2))
@@ -490,10 +489,11 @@ Module Module1
                             ' frosted seasons whose date falls before this class centre.
                             Call normal_01((zorro + inc / 2 - tm_) / tm_45, aa1)
 
-                            ' Adding dlf turns a season position back into a day of year. Past 365
-                            ' it wraps and anioz marks the following year. Example with dlf 235:
-                            ' centre 150 gives 385, i.e. day 20 of the next year.
-                            zernd = Int(zorro + inc / 2 + dlf)
+                            ' Season position 1 is day dlf, so adding dlf - 1 turns a position back
+                            ' into a day of year. Past 365 it wraps and anioz marks the following
+                            ' year. Example with dlf 235: centre 150 gives 384, i.e. day 19 of the
+                            ' next year.
+                            zernd = Int(zorro + inc / 2 + dlf - 1)
 
                             If zernd > 365 Then
                                 zernd = zernd - 365
@@ -553,6 +553,8 @@ Module Module1
                     For zj = 1 To 10
                         zfff(zb1, zj) = 0
                         fdd_med(zb1, zj) = 0
+                        mesz(zb1, zj) = 0
+                        fecha(zq, zb1, zj) = Nothing
                     Next
                 Next zb1
             End If
@@ -1084,8 +1086,8 @@ Module Module1
                         rain_ = dia_v(4).ToString("0.0", CultureInfo.InvariantCulture)
                     End If
 
-                    ' Pads srad, tmax, tmin and rain to six characters each. Example: 9.5 gets
-                    ' three spaces and -12.3 one.
+                    ' Pads srad, tmax, tmin, rain and dewpoint to six characters each. Example:
+                    ' 9.5 gets three spaces and -12.3 one.
                     a_space = "   "
                     If srad_.Length = 4 Then
                         srad = "  "
@@ -1123,6 +1125,11 @@ Module Module1
 
                     Dim tt As String
                     tt = dia_v(6).ToString("0.0", CultureInfo.InvariantCulture)
+                    If tt.Length = 5 Then
+                        a_space = " "
+                    ElseIf tt.Length = 4 Then
+                        a_space = "  "
+                    End If
 
                     ' DEWP takes dia_v(6) and WIND dia_v(5), matching the header order.
                     sw.WriteLine(Trim(Str(year_)) + dia_year_str + srad + srad_ + tmax + tmax_ + tmin + tmin_ + rain + rain_ + a_space + tt + wind + wind_)

@@ -40,18 +40,25 @@ Public Class JobTests
     End Sub
 
     ' 0 °C: first frosts on season days 101 and 121 (mean 111, SD 10), so the classes start at
-    ' 91 by 4 and class 1 is centred on 93 = day 328, 24 November, with P = Φ(-1.8) = 4 %. Last
-    ' frosts 141 and 161: class 1 at 133 = day 368, 3 January, P = 1 - Φ(-1.8) = 96 %. -2 °C:
-    ' first and last both on 101 and 121. -4 °C frosts one season only: every class is 0 %.
+    ' 91 by 4 and class 1 is centred on 93 = day 327, 23 November, with P = Φ(-1.8) = 4 %. Last
+    ' frosts 141 and 161: class 1 at 133 = day 367, 2 January, P = 1 - Φ(-1.8) = 96 %. -2 °C:
+    ' first and last both on 101 and 121. -4 °C frosts one season only: every class is 0 % with
+    ' no date. So is every class when both seasons frost on day 101 alone, with no spread.
     <Fact>
     Sub Frost_report_gives_dates_and_probabilities_by_threshold()
         Dim lines = run.Lines("ABCD_frostout.csv")
         Assert.Equal(15, lines.Length)
         Assert.Equal("First and last frost dates with their probabilities (%)", lines(0))
         Dim first = lines(5).Split(","c), last = lines(14).Split(","c)
-        Assert.Equal({"11/24/2000", " 4", "01/03/2001", " 96", "11/24/2000", " 4", "11/24/2000", " 96"}, first.Take(8))
-        Assert.Equal({"12/30/2000", " 96", "02/08/2001", " 4", "12/30/2000", " 96", "12/30/2000", " 4"}, last.Take(8))
-        Assert.Equal({" 0", " 0", " 0", " 0"}, {first(9), first(11), last(9), last(11)})
+        Assert.Equal({"11/23/2000", " 4", "01/02/2001", " 96", "11/23/2000", " 4", "11/23/2000", " 96"}, first.Take(8))
+        Assert.Equal({"12/29/2000", " 96", "02/07/2001", " 4", "12/29/2000", " 96", "12/29/2000", " 4"}, last.Take(8))
+        Assert.Equal({"00:00:00", " 0", "00:00:00", " 0"}, first.Skip(8))
+        Assert.Equal({"00:00:00", " 0", "00:00:00", " 0"}, last.Skip(8))
+
+        Dim folder = Station.NewFolder()
+        Dim sameDay As New Dictionary(Of Date, Single) From {{#12/1/2001#, -5}, {#12/1/2002#, -5}}
+        Station.Run(folder, Station.WriteRecord(folder, sameDay, "dd/MM/yyyy"), "40.5", False)
+        Assert.Equal(String.Join(",", Enumerable.Repeat("00:00:00, 0", 6)), File.ReadAllLines(Path.Combine(folder, "ABCD_frostout.csv"))(5))
     End Sub
 
     ' Season minima -5 and -3: mean -4, SD √2, so the Gumbel scale is √2/1.283 = 1.102 and the
@@ -66,13 +73,14 @@ Public Class JobTests
         Assert.Equal(" 0, 100, 100, 100", lines(33))
     End Sub
 
-    ' With wind 0 and e 5.898 kPa (0.34 - 0.14√e = 0) and srad above 0.75 Ra, ET0 is
-    ' 0.77 × 35 × Δ/(Δ + γ)/λ: 6.816, 7.108 and 7.387 mm/d at 15, 17 and 19 °C. Mean 7.10, SD 0.29.
+    ' With wind 0, srad above 0.75 Ra and dewpoint -2 °C (e = 0.5396 kPa, so 0.34 - 0.14√e =
+    ' 0.2372), ET0 is (0.77 × 35 - 0.2372 × BL) × Δ/(Δ + γ)/λ: 4.790, 4.936 and 5.067 mm/d for
+    ' 20/10, 22/12 and 24/14 °C. Mean 4.93, SD 0.14.
     <Fact>
     Sub Et0_report_gives_weekly_mean_and_sd()
         Dim lines = run.Lines("ABCD_et0.csv")
         Assert.Equal(53, lines.Length)
-        Assert.Equal(" 4, 7.1, .29", lines(1))
+        Assert.Equal(" 4, 4.93, .14", lines(1))
         Assert.StartsWith(" 361,", lines(52))
     End Sub
 
@@ -85,11 +93,14 @@ Public Class JobTests
         Assert.Equal(" 4, 0, 0, 0, 7, 7, 7, 14, 14, 14", lines(3))
     End Sub
 
+    ' Week 1: 15, 17 and 19 °C. The last week of 2003 averages -0.5 °C and still counts: 15, 17
+    ' and -0.5 give 10.5 and SD 9.58.
     <Fact>
     Sub Temperature_report_gives_weekly_mean_and_sd()
         Dim lines = run.Lines("ABCD_t_avg.csv")
         Assert.Equal(53, lines.Length)
         Assert.Equal(" 4, 17, 2", lines(1))
+        Assert.Equal(" 361, 10.5, 9.58", lines(52))
     End Sub
 
     <Fact>
@@ -97,8 +108,8 @@ Public Class JobTests
         Dim lines = run.Lines("ABCD013.WTH")
         Assert.Equal(5 + 365 * 3, lines.Length)
         Assert.Equal("  ABCD   40.500   -3.700 -99.0 -99.0 -99.0 -99.0 -99.0", lines(3))
-        Assert.Equal("2001001  35.0  20.0  10.0   3.0   5.9   0.0", lines(5))
-        Assert.Equal("2002010  35.0  22.0  -1.0   1.0   5.9   0.0", lines(5 + 365 + 9))
+        Assert.Equal("2001001  35.0  20.0  10.0   3.0  -2.0   0.0", lines(5))
+        Assert.Equal("2002010  35.0  22.0  -1.0   1.0  -2.0   0.0", lines(5 + 365 + 9))
     End Sub
 
     <Fact>

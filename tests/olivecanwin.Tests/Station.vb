@@ -9,20 +9,21 @@ Imports System.Globalization
 Module Station
     ''' <summary>
     ''' Three whole years, 2001 to 2003 (none leap). Every day has srad 35 MJ/m2, wind 0 and
-    ''' e 5.898 kPa; tmax/tmin are 20/10, 22/12 and 24/14 °C and rain 3, 1 and 2 mm by year.
-    ''' The frost days replace tmin. Returns the file's path, named ABCD... for the DSSAT file.
+    ''' dewpoint -2 °C; tmax/tmin are 20/10, 22/12 and 24/14 °C and rain 3, 1 and 2 mm by year.
+    ''' Days 358 to 364 of 2003, past the last season, have tmin -25 °C. The frost days replace
+    ''' tmin. Returns the file's path, named ABCD... for the DSSAT file.
     ''' </summary>
     Function WriteRecord(folder As String, frosts As Dictionary(Of Date, Single), format As String) As String
         Dim path = IO.Path.Combine(folder, "ABCD_daily.csv")
         Using sw As New StreamWriter(path)
-            sw.Write("date,srad,tmax,tmin,rain,wind,e" & vbLf)
+            sw.Write("date,srad,tmax,tmin,rain,wind,dewp" & vbLf)
             Dim d As New Date(2001, 1, 1)
             Do While d.Year < 2004
                 Dim tmax = 20 + 2 * (d.Year - 2001)
-                Dim tmin As Single = tmax - 10
+                Dim tmin As Single = If(d.Year = 2003 AndAlso d.DayOfYear >= 358 AndAlso d.DayOfYear <= 364, -25, tmax - 10)
                 If frosts.ContainsKey(d) Then tmin = frosts(d)
                 Dim rain = {3, 1, 2}(d.Year - 2001)
-                sw.Write(String.Format(CultureInfo.InvariantCulture, "{0},35,{1},{2},{3},0,5.898" & vbLf, d.ToString(format, CultureInfo.InvariantCulture), tmax, tmin, rain))
+                sw.Write(String.Format(CultureInfo.InvariantCulture, "{0},35,{1},{2},{3},0,-2" & vbLf, d.ToString(format, CultureInfo.InvariantCulture), tmax, tmin, rain))
                 d = d.AddDays(1)
             Loop
         End Using
