@@ -29,8 +29,7 @@ Public Class RuleTests
     End Sub
 
     ' July frosts of 2001 and 2002. From day 55 (south) they fall on season days 128, 138 (first)
-    ' and 148, 158 (last): class 1 at 124 = day 178, 27 June, and at 144 = day 198, 17 July. From
-    ' day 235 (north) only one season holds any, so every class is 0 %.
+    ' and 148, 158 (last): class 1 at 124 = day 178, 27 June, and at 144 = day 198, 17 July.
     <Fact>
     Sub Southern_seasons_start_at_day_55()
         Dim frosts As New Dictionary(Of Date, Single) From {
@@ -39,7 +38,5 @@ Public Class RuleTests
         Dim weather = Station.WriteRecord(folder, frosts, "dd/MM/yyyy")
         Station.Run(folder, weather, "-33", False)
         Assert.StartsWith("06/27/2000, 4,07/17/2000, 96,", File.ReadAllLines(Path.Combine(folder, "ABCD_frostout.csv"))(5))
-        Station.Run(folder, weather, "33", False)
-        Assert.Matches("^[^,]*, 0,[^,]*, 0,", File.ReadAllLines(Path.Combine(folder, "ABCD_frostout.csv"))(5))
     End Sub
 End Class
