@@ -29,7 +29,7 @@ Module Module1
     Public ndm As Integer() = {0, 31, 28, 31, 30, 31, 30, 31, 31, 30, 31, 30, 31}
     Sub Main()
 
-        Dim doy, tmn, tmx, rd, patm, rs_, eto, zm1, themp_med, cum_dd As Single
+        Dim doy, tmn, tmx, wind, vapour_pressure, rs_, eto, zm1, themp_med, cum_dd As Single
         Dim rm1(90, 366, 20) As Single
         ' Slots 1..10 of rm1 re-ordered by season day, starting at dlf.
         Dim rm2(90, 366, 10) As Single
@@ -50,11 +50,11 @@ Module Module1
         Dim tlim_max(3) As Single
         Dim sum_per, sum_dd, desvi_dd, desvi_dp, li, inc, aa1, p_balance, yu, yu2 As Single
         Dim maxi(100) As Single
-        Dim exe_path, file_in, amo, file_all As String
-        Dim zb, zbb, zo, long_lines, dlf, cont2, zj, zdd, dlf1, zq, z As Integer
+        Dim work_dir, file_in, linea, file_station As String
+        Dim last_year, first_year, zo, long_lines, dlf, cont2, zj, zdd, dlf1, zq, z As Integer
         Dim mesz(2, 10) As Integer
         Dim anioz(2, 10) As Integer
-        Dim zt, soni, cont, zb1, nclases, zernd, zmm, p, qnv As Integer
+        Dim cont, zb1, nclases, zernd, zmm, p, qnv As Integer
         Dim cont_et0(52) As Integer
         Dim nrisk As Integer
         Dim contfdd_doy(52) As Integer
@@ -69,9 +69,9 @@ Module Module1
         Dim fecha1 As Date
         Dim weather_dssat, nomfilein As String
 
-        exe_path = CurDir()
+        work_dir = CurDir()
         file_in = My.Forms.Form1.outfile_climagen
-        file_all = My.Forms.Form1.infile_climagen2
+        file_station = My.Forms.Form1.infile_climagen2
 
 
         tlim_min(1) = -90 : tlim_max(1) = 0
@@ -83,68 +83,66 @@ Module Module1
         Dim lines_ = strf.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
 
         long_lines = lines_.Length - 1
-        amo = lines_(1)
-        Dim amo_split() As String = amo.Split(",")
+        linea = lines_(1)
+        Dim first_fields() As String = linea.Split(",")
         ' With a trailing newline the last element of the split is empty, so index long_lines - 1
         ' holds the last record. Index 0 is the header.
-        amo = lines_((long_lines - 1))
-        Dim amo_split2() As String = amo.Split(",")
+        linea = lines_((long_lines - 1))
+        Dim last_fields() As String = linea.Split(",")
 
-        Dim fecha_inicia2, fecha_inicia1 As Date
+        Dim last_date, first_date As Date
 
         ' All three date parsers follow this checkbox, so the input must use one format
         ' throughout.
         If My.Forms.Form1.date_format_us_cb.Checked = True Then
-            fecha_inicia2 = Date.ParseExact(amo_split2(0), "MM/dd/yyyy", CultureInfo.InvariantCulture)
-            fecha_inicia1 = Date.ParseExact(amo_split(0), "MM/dd/yyyy", CultureInfo.InvariantCulture)
+            last_date = Date.ParseExact(last_fields(0), "MM/dd/yyyy", CultureInfo.InvariantCulture)
+            first_date = Date.ParseExact(first_fields(0), "MM/dd/yyyy", CultureInfo.InvariantCulture)
         Else
-            fecha_inicia2 = Date.ParseExact(amo_split2(0), "dd/MM/yyyy", CultureInfo.InvariantCulture)
-            fecha_inicia1 = Date.ParseExact(amo_split(0), "dd/MM/yyyy", CultureInfo.InvariantCulture)
+            last_date = Date.ParseExact(last_fields(0), "dd/MM/yyyy", CultureInfo.InvariantCulture)
+            first_date = Date.ParseExact(first_fields(0), "dd/MM/yyyy", CultureInfo.InvariantCulture)
 
         End If
 
         ' Years are stored as offsets from the first record's year, so the first and last lines
         ' must bound the date range.
-        zbb = fecha_inicia1.Year
-        zb = fecha_inicia2.Year
-        cont = zb - zbb + 1
-        zt = zbb
-        soni = zb
+        first_year = first_date.Year
+        last_year = last_date.Year
+        cont = last_year - first_year + 1
 
         ' The second line of this file holds latitude, longitude and altitude. Latitude and
         ' altitude reach ET0_PM_FAO through module fields, so this read must come before the ET0
         ' loop.
-        Using strd As New StreamReader(file_all)
-            amo = strd.ReadLine()
-            amo = strd.ReadLine()
-            Dim espacio1() As String = amo.Split(",")
+        Using strd As New StreamReader(file_station)
+            linea = strd.ReadLine()
+            linea = strd.ReadLine()
+            Dim espacio1() As String = linea.Split(",")
             latitude_deg = Val(espacio1(0))
             longi = Val(espacio1(1))
             altitude = Val(espacio1(2))
         End Using
 
-        Dim nxx As String
-        Dim nxx2 As String
+        Dim year_2d As String
+        Dim n_years As String
         ' Str puts a leading space before a positive number, so Str(1995) is " 1995" and
         ' Substring(3, 2) gives "95".
-        nxx = Trim(Str(zt).Substring(3, 2))
-        nxx2 = Trim(Str(cont))
+        year_2d = Trim(Str(first_year).Substring(3, 2))
+        n_years = Trim(Str(cont))
 
-        Dim fifi As String = GetFileName(file_in)
-        nomfilein = fifi.Substring(0, 4)
+        Dim file_name As String = GetFileName(file_in)
+        nomfilein = file_name.Substring(0, 4)
 
         ' Example: input file ABCD..., first year 1995 and 12 years give ABCD9512.WTH, written in
         ' the current directory.
-        weather_dssat = nomfilein & nxx & nxx2 & ".WTH"
+        weather_dssat = nomfilein & year_2d & n_years & ".WTH"
 
         read_weather_dt(nomfilein, file_in, weather_dssat, latitude_deg, longi)
 
         Using sr As New StreamReader(file_in)
-            amo = sr.ReadLine()
-            amo = sr.ReadLine()
+            linea = sr.ReadLine()
+            linea = sr.ReadLine()
 
-            Do While Not amo Is Nothing
-                Dim espaciosf() As String = amo.Split(",")
+            Do While Not linea Is Nothing
+                Dim espaciosf() As String = linea.Split(",")
                 long_lines = long_lines + 1
 
 
@@ -158,25 +156,25 @@ Module Module1
                 doy = fecha1.DayOfYear
 
                 ' Year offset starting at 1; rm1 holds at most 90 years.
-                zo = zo - zbb + 1
+                zo = zo - first_year + 1
                 ' rm1 slots: 1 wind (u2), 4 solar radiation, 5 rain, 6 dewpoint (°C), 7 tmax, 8
                 ' tmin, 10 ET0, 11 mean temperature. ET0 takes the vapour pressure at the dewpoint.
                 rm1(zo, doy, 1) = Val(espaciosf(5))
-                rd = rm1(zo, doy, 1)
+                wind = rm1(zo, doy, 1)
                 rm1(zo, doy, 4) = Val(espaciosf(1))
                 rs_ = rm1(zo, doy, 4)
                 rm1(zo, doy, 5) = Val(espaciosf(4))
                 rm1(zo, doy, 6) = Val(espaciosf(6))
-                patm = es(Val(espaciosf(6)))
+                vapour_pressure = es(Val(espaciosf(6)))
                 rm1(zo, doy, 7) = Val(espaciosf(2))
                 tmx = rm1(zo, doy, 7)
                 rm1(zo, doy, 8) = Val(espaciosf(3))
                 tmn = rm1(zo, doy, 8)
 
-                ET0_PM_FAO(doy, tmx, tmn, rs_, rd, patm, eto)
+                ET0_PM_FAO(doy, tmx, tmn, rs_, wind, vapour_pressure, eto)
                 rm1(zo, doy, 10) = eto
                 rm1(zo, doy, 11) = .5 * (tmx + tmn)
-                amo = sr.ReadLine()
+                linea = sr.ReadLine()
             Loop
         End Using
 
@@ -185,8 +183,8 @@ Module Module1
         'Acumulados semanales de precipitacion, ET0 y temperatura
         '--------------------------------------
 
-        For z = zbb To zb
-            zo = z - zbb + 1
+        For z = first_year To last_year
+            zo = z - first_year + 1
             doy = 0
 
             ' 52 weeks of 7 days cover days 1 to 364; days 365 and 366 enter no weekly value.
@@ -230,8 +228,8 @@ Module Module1
         '--------------------------------------
         'Precipitacion media mensual
         '--------------------------------------
-        For z = zbb To zb
-            zo = z - zbb + 1
+        For z = first_year To last_year
+            zo = z - first_year + 1
             doy = 0
 
             For zm = 1 To 12
@@ -250,8 +248,8 @@ Module Module1
         Next
 
         'Promedio y desviacion estandar de temperatura
-        For z = zbb To zb
-            zo = z - zbb + 1
+        For z = first_year To last_year
+            zo = z - first_year + 1
 
             For jt As Integer = 1 To 52
                 ' Weeks that had no day with positive ET0 are skipped, as for the ET0 statistics.
@@ -266,8 +264,8 @@ Module Module1
         Next
 
         'Promedio y desviacion estandar de ET0
-        For z = zbb To zb
-            zo = z - zbb + 1
+        For z = first_year To last_year
+            zo = z - first_year + 1
 
             For jt As Integer = 1 To 52
                 If et0b(zo, jt) > 0 Then
@@ -297,7 +295,7 @@ Module Module1
         Next
 
         'Precipitacion semanal y deciles
-        cont = zb - zbb + 1
+        cont = last_year - first_year + 1
         For wk As Integer = 1 To 52
             For zo = 1 To cont
                 U(zo) = rrr(zo, wk)
@@ -317,9 +315,9 @@ Module Module1
         Next
 
         ' Stops one year early because each season also reads the following year (zo + 1).
-        For z = zbb To zb - 1
+        For z = first_year To last_year - 1
 
-            zo = z - zbb + 1
+            zo = z - first_year + 1
             ' A season runs from day 235 (23 August in a 365-day year) to day 234 of the next
             ' year, so a northern winter is not split at New Year. Southern stations start at day
             ' 55 instead.
@@ -366,7 +364,7 @@ Module Module1
         Next
 
         ' Number of complete seasons, one less than the number of calendar years.
-        cont = soni - zt
+        cont = last_year - first_year
 
         For zq = 1 To 3
 
@@ -374,7 +372,7 @@ Module Module1
 
             For zo = 1 To cont
 
-                z = zo + zt - 1
+                z = zo + first_year - 1
 
                 pco(zo) = 0
                 pcod(zo) = 0
@@ -604,7 +602,7 @@ Module Module1
             zdoy(dpt1) = doy
         Next
 
-        name_csv = exe_path + "\" + My.Forms.Form1.selected_station
+        name_csv = work_dir + "\" + My.Forms.Form1.selected_station
         copy_csv(name_csv)
 
     End Sub
