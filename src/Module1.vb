@@ -11,7 +11,7 @@ Module Module1
     ''' (1..10).
     ''' </summary>
     Public xz(3, 20, 20) As Single
-    Public U(100) As Single
+    Public rain_sorted(100) As Single
     ''' <summary>
     ''' Rows for tmin -30..0 °C; columns for 10, 20 and 30 seasons.
     ''' </summary>
@@ -29,7 +29,7 @@ Module Module1
     Public ndm As Integer() = {0, 31, 28, 31, 30, 31, 30, 31, 31, 30, 31, 30, 31}
     Sub Main()
 
-        Dim doy, tmn, tmx, wind, vapour_pressure, rs_, eto, zm1, themp_med, cum_dd As Single
+        Dim doy, tmn, tmx, wind, vapour_pressure, rs_, eto, et0_sum, tem_sum, rain_sum As Single
         Dim rm1(90, 366, 20) As Single
         ' Slots 1..10 of rm1 re-ordered by season day, starting at dlf.
         Dim rm2(90, 366, 10) As Single
@@ -54,16 +54,16 @@ Module Module1
         Dim last_year, first_year, zo, long_lines, dlf, cont2, zj, zdd, dlf1, zq, z As Integer
         Dim mesz(2, 10) As Integer
         Dim anioz(2, 10) As Integer
-        Dim cont, zb1, nclases, zernd, zmm, p, qnv As Integer
+        Dim cont, zb1, nclases, zernd, zmm, p, n_days As Integer
         Dim cont_et0(52) As Integer
         Dim nrisk As Integer
-        Dim contfdd_doy(52) As Integer
+        Dim cont_tem(52) As Integer
         Dim yr1, yr2 As Integer
         Dim zm As Integer
-        Dim rrr(90, 52) As Single
+        Dim rain_week(90, 52) As Single
         Dim rma(90, 12) As Single
-        Dim promedio_doy(52) As Single
-        Dim promedio_doy2(52) As Single
+        Dim promedio_tem(52) As Single
+        Dim desviacion_tem(52) As Single
         Dim tmab(100, 52) As Single
         Dim longi As Single
         Dim fecha1 As Date
@@ -189,39 +189,39 @@ Module Module1
 
             ' 52 weeks of 7 days cover days 1 to 364; days 365 and 366 enter no weekly value.
             For j As Integer = 1 To 52 'Recorre semanas
-                zm1 = 0
-                cum_dd = 0
-                themp_med = 0
-                qnv = 0
+                et0_sum = 0
+                rain_sum = 0
+                tem_sum = 0
+                n_days = 0
 
                 For p = 1 To 7   ' por semanas
 
                     doy = doy + 1
 
-                    cum_dd = cum_dd + rm1(zo, doy, 5)
+                    rain_sum = rain_sum + rm1(zo, doy, 5)
 
                     ' Only days with positive ET0 count toward the weekly means, so days never
                     ' read (left at 0) drop out. Rain is summed over all seven days.
                     If rm1(zo, doy, 10) > 0 Then
-                        zm1 = zm1 + rm1(zo, doy, 10)
-                        themp_med = themp_med + rm1(zo, doy, 11)
-                        qnv = qnv + 1
+                        et0_sum = et0_sum + rm1(zo, doy, 10)
+                        tem_sum = tem_sum + rm1(zo, doy, 11)
+                        n_days = n_days + 1
                     End If
 
                 Next
 
-                If qnv > 0 Then
-                    et0b(zo, j) = zm1 / qnv 'promedio 7 días
-                    tmab(zo, j) = themp_med / qnv 'promedio 7 días
+                If n_days > 0 Then
+                    et0b(zo, j) = et0_sum / n_days 'promedio 7 días
+                    tmab(zo, j) = tem_sum / n_days 'promedio 7 días
                 End If
 
-                rrr(zo, j) = cum_dd
+                rain_week(zo, j) = rain_sum
                 cont_et0(j) = 0
-                contfdd_doy(j) = 0
+                cont_tem(j) = 0
                 promedio(j) = 0
                 desviacion(j) = 0
-                promedio_doy(j) = 0
-                promedio_doy2(j) = 0
+                promedio_tem(j) = 0
+                desviacion_tem(j) = 0
             Next
         Next
 
@@ -234,14 +234,14 @@ Module Module1
 
             For zm = 1 To 12
 
-                cum_dd = 0
+                rain_sum = 0
 
                 For p = 1 To ndm(zm)
                     doy = doy + 1
-                    cum_dd = cum_dd + rm1(zo, doy, 5)
+                    rain_sum = rain_sum + rm1(zo, doy, 5)
                 Next
 
-                rma(zo, zm) = cum_dd / ndm(zm)
+                rma(zo, zm) = rain_sum / ndm(zm)
 
             Next
 
@@ -254,9 +254,9 @@ Module Module1
             For jt As Integer = 1 To 52
                 ' Weeks that had no day with positive ET0 are skipped, as for the ET0 statistics.
                 If et0b(zo, jt) > 0 Then
-                    contfdd_doy(jt) = contfdd_doy(jt) + 1
-                    promedio_doy(jt) = promedio_doy(jt) + tmab(zo, jt)
-                    promedio_doy2(jt) = promedio_doy2(jt) + (tmab(zo, jt)) ^ 2
+                    cont_tem(jt) = cont_tem(jt) + 1
+                    promedio_tem(jt) = promedio_tem(jt) + tmab(zo, jt)
+                    desviacion_tem(jt) = desviacion_tem(jt) + (tmab(zo, jt)) ^ 2
                 End If
 
             Next
@@ -288,8 +288,8 @@ Module Module1
             promedio(jt) = 0
             desviacion(jt) = 0
 
-            tem_med(jt) = promedio_doy(jt) / contfdd_doy(jt)
-            sd_tem(jt) = Math.Sqrt(promedio_doy2(jt) / contfdd_doy(jt) - tem_med(jt) ^ 2) * Math.Sqrt(contfdd_doy(jt) / (contfdd_doy(jt) - 1))
+            tem_med(jt) = promedio_tem(jt) / cont_tem(jt)
+            sd_tem(jt) = Math.Sqrt(desviacion_tem(jt) / cont_tem(jt) - tem_med(jt) ^ 2) * Math.Sqrt(cont_tem(jt) / (cont_tem(jt) - 1))
             promedio(jt) = 0
             desviacion(jt) = 0
         Next
@@ -298,18 +298,18 @@ Module Module1
         cont = last_year - first_year + 1
         For wk As Integer = 1 To 52
             For zo = 1 To cont
-                U(zo) = rrr(zo, wk)
+                rain_sorted(zo) = rain_week(zo, wk)
             Next
 
-            ' las precips semanales en arreglo U
+            ' las precips semanales en arreglo rain_sorted
 
-            Call Selectionsort(U, 1, cont)
-            ' Level p takes the sorted value at Int(p/10 × cont). Example: 20 years give U(2) for
-            ' 10 % and U(18) for 90 %. With fewer than 10 years the 10 % level reads U(0), which
-            ' is never written and stays 0.
+            Call Selectionsort(rain_sorted, 1, cont)
+            ' Level p takes the sorted value at Int(p/10 × cont). Example: 20 years give
+            ' rain_sorted(2) for 10 % and rain_sorted(18) for 90 %. With fewer than 10 years the
+            ' 10 % level reads rain_sorted(0), which is never written and stays 0.
             For p = 1 To 9
                 zj = Int(p / 10 * cont)
-                pre_week(wk, p) = U(zj)
+                pre_week(wk, p) = rain_sorted(zj)
             Next
 
         Next
