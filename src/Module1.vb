@@ -10,7 +10,7 @@ Module Module1
     ''' Frost probabilities in percent by threshold (1..3), first or last frost (1..2) and class
     ''' (1..10).
     ''' </summary>
-    Public xz(3, 20, 20) As Single
+    Public frost_pct(3, 20, 20) As Single
     Public rain_sorted(100) As Single
     ''' <summary>
     ''' Rows for tmin -30..0 °C; columns for 10, 20 and 30 seasons.
@@ -33,28 +33,27 @@ Module Module1
         Dim rm1(90, 366, 20) As Single
         ' Slots 1..10 of rm1 re-ordered by season day, starting at dlf.
         Dim rm2(90, 366, 10) As Single
-        Dim pco(90) As Single
-        Dim pcod(90) As Single
-        Dim promedio_dd, promedio_dp, desv_dd, desv_pd As Single
+        Dim first_frost(90) As Single
+        Dim last_frost(90) As Single
+        Dim mean_first, mean_last, sd_first, sd_last As Single
         Dim et0b(90, 52) As Single
         Dim promedio(52) As Single
         Dim desviacion(52) As Single
-        Dim ap, app As Single
-        Dim fdd_med(2, 10) As Single
-        Dim zfff(2, 10) As Single
-        Dim tm_, tm_45, pc90, pc50, asmin, assmin As Single
-        Dim f(3) As Single
-        Dim sdpcd90, cpml90 As Single
+        Dim n_first, n_last As Single
+        Dim class_pct(2, 10) As Single
+        Dim class_doy(2, 10) As Single
+        Dim mean_day, sd_day, mean_first_doy, mean_last_doy, mean_tmin, sd_tmin As Single
+        Dim gumbel_scale, gumbel_location As Single
         Dim zfecha(2, 10) As Single
         Dim tlim_min(3) As Single
         Dim tlim_max(3) As Single
-        Dim sum_per, sum_dd, desvi_dd, desvi_dp, li, inc, aa1, p_balance, yu, yu2 As Single
-        Dim maxi(100) As Single
+        Dim sum_first, sum_last, sum_first2, sum_last2, li, inc, cdf, p_frost, sum_tmin, sum_tmin2 As Single
+        Dim tmin_season(100) As Single
         Dim work_dir, file_in, linea, file_station As String
-        Dim last_year, first_year, zo, long_lines, dlf, cont2, zj, zdd, dlf1, zq, z As Integer
+        Dim last_year, first_year, zo, long_lines, dlf, days_year, zj, zdd, dlf1, zq, z As Integer
         Dim mesz(2, 10) As Integer
         Dim anioz(2, 10) As Integer
-        Dim cont, zb1, nclases, zernd, zmm, p, n_days As Integer
+        Dim cont, zb1, nclases, centre_doy, zmm, p, n_days As Integer
         Dim cont_et0(52) As Integer
         Dim nrisk As Integer
         Dim cont_tem(52) As Integer
@@ -325,13 +324,13 @@ Module Module1
             dlf1 = 234
 
 
-            ' Every year divisible by 4 counts as leap. With cont2 365 the season holds 131 + 234
-            ' = 365 days; with 366 it holds 366.
+            ' Every year divisible by 4 counts as leap. With days_year 365 the season holds 131 +
+            ' 234 = 365 days; with 366 it holds 366.
             If Int(z / 4) = z / 4 Then
-                cont2 = 366
+                days_year = 366
 
             Else
-                cont2 = 365
+                days_year = 365
             End If
 
             If latitude_deg < 0 Then
@@ -344,7 +343,7 @@ Module Module1
 
             zj = 0
 
-            For zdd = dlf To cont2
+            For zdd = dlf To days_year
                 zj = zj + 1
                 For zm = 1 To 10
                     rm2(zo, zj, zm) = rm1(zo, zdd, zm)
@@ -374,45 +373,45 @@ Module Module1
 
                 z = zo + first_year - 1
 
-                pco(zo) = 0
-                pcod(zo) = 0
+                first_frost(zo) = 0
+                last_frost(zo) = 0
 
                 If Int(z / 4) = z / 4 Then
-                    cont2 = 366
+                    days_year = 366
 
                 Else
-                    cont2 = 365
+                    days_year = 365
 
                 End If
 
-                ' pco is the first frost day counted from dlf and pcod the last; 0 means no frost
-                ' that season. tlim_min of -90 leaves only the upper limit, so the thresholds are
-                ' tmin at or below 0, -2 and -4 °C. Days with no record hold 0 and so meet the 0
-                ' °C threshold.
-                For zj = 1 To cont2
+                ' first_frost is the first frost day counted from dlf and last_frost the last; 0
+                ' means no frost that season. tlim_min of -90 leaves only the upper limit, so the
+                ' thresholds are tmin at or below 0, -2 and -4 °C. Days with no record hold 0 and
+                ' so meet the 0 °C threshold.
+                For zj = 1 To days_year
                     tmn = rm2(zo, zj, 8)
                     If tmn >= tlim_min(zq) And tmn <= tlim_max(zq) Then
-                        pco(zo) = zj
+                        first_frost(zo) = zj
                         Exit For
                     End If
                 Next
 
-                For zj = cont2 To 1 Step -1
+                For zj = days_year To 1 Step -1
                     tmn = rm2(zo, zj, 8)
                     If tmn > tlim_min(zq) And tmn <= tlim_max(zq) Then
-                        pcod(zo) = zj
+                        last_frost(zo) = zj
                         Exit For
                     End If
                 Next
 
 
-                For zj = 1 To cont2
+                For zj = 1 To days_year
                     tmn = rm2(zo, zj, 8)
-                    ' maxi starts at 0 and is never reset, so each season stores the smaller of 0
-                    ' and its lowest tmin. The three thresholds rescan the same data and get the
-                    ' same values.
-                    If tmn < maxi(zo) Then
-                        maxi(zo) = tmn 'obtencion de tmin
+                    ' tmin_season starts at 0 and is never reset, so each season stores the smaller
+                    ' of 0 and its lowest tmin. The three thresholds rescan the same data and get
+                    ' the same values.
+                    If tmn < tmin_season(zo) Then
+                        tmin_season(zo) = tmn 'obtencion de tmin
                     End If
 
                 Next
@@ -421,136 +420,132 @@ Module Module1
             Next
 
 
-            ap = 0
-            app = 0
-            sum_per = 0
-            sum_dd = 0
-            desvi_dd = 0
-            desvi_dp = 0
-            yu = 0
-            yu2 = 0
+            n_first = 0
+            n_last = 0
+            sum_first = 0
+            sum_last = 0
+            sum_first2 = 0
+            sum_last2 = 0
+            sum_tmin = 0
+            sum_tmin2 = 0
 
 
             For zo = 1 To cont
-                ' Only seasons with a frost enter the date statistics, so ap and app are always
-                ' equal. The minimum-temperature sums use every season.
-                If pco(zo) <> 0 Then
-                    ap = ap + 1
-                    sum_per = sum_per + pco(zo)
-                    desvi_dd = desvi_dd + pco(zo) ^ 2
-                    app = app + 1
-                    sum_dd = sum_dd + pcod(zo)
-                    desvi_dp = desvi_dp + pcod(zo) ^ 2
+                ' Only seasons with a frost enter the date statistics, so n_first and n_last are
+                ' always equal. The minimum-temperature sums use every season.
+                If first_frost(zo) <> 0 Then
+                    n_first = n_first + 1
+                    sum_first = sum_first + first_frost(zo)
+                    sum_first2 = sum_first2 + first_frost(zo) ^ 2
+                    n_last = n_last + 1
+                    sum_last = sum_last + last_frost(zo)
+                    sum_last2 = sum_last2 + last_frost(zo) ^ 2
                 End If
-                yu = yu + maxi(zo)
-                yu2 = yu2 + maxi(zo) ^ 2
+                sum_tmin = sum_tmin + tmin_season(zo)
+                sum_tmin2 = sum_tmin2 + tmin_season(zo) ^ 2
             Next
 
             'Promedio y desviacion estandar de la temperatura minima
-            asmin = yu / cont
-            assmin = Math.Sqrt(yu2 / cont - asmin ^ 2) * Math.Sqrt(cont / (cont - 1))
+            mean_tmin = sum_tmin / cont
+            sd_tmin = Math.Sqrt(sum_tmin2 / cont - mean_tmin ^ 2) * Math.Sqrt(cont / (cont - 1))
 
             ' At least two frost seasons, not all on the same first or last day, are needed for a
             ' spread; otherwise all probabilities are set to 0 and no dates are given.
-            If ap > 1 AndAlso desvi_dd / ap - (sum_per / ap) ^ 2 > 0 AndAlso desvi_dp / app - (sum_dd / app) ^ 2 > 0 Then
-                promedio_dd = sum_per / ap  'dia juliano de inicio
+            If n_first > 1 AndAlso sum_first2 / n_first - (sum_first / n_first) ^ 2 > 0 AndAlso sum_last2 / n_last - (sum_last / n_last) ^ 2 > 0 Then
+                mean_first = sum_first / n_first  'dia juliano de inicio
                 ' Unlike the weekly statistics, these SDs are not corrected by n/(n - 1).
-                desv_dd = Math.Sqrt(CSng(desvi_dd / ap - promedio_dd ^ 2))
+                sd_first = Math.Sqrt(sum_first2 / n_first - mean_first ^ 2)
 
-                promedio_dp = sum_dd / app  'dia juliano de fin
-                desv_pd = Math.Sqrt(CSng(desvi_dp / app - promedio_dp ^ 2))
+                mean_last = sum_last / n_last  'dia juliano de fin
+                sd_last = Math.Sqrt(sum_last2 / n_last - mean_last ^ 2)
 
                 nclases = 10
 
                 For zb1 = 1 To 2
                     'Paso 1: media de la fecha y su desviación estándar
                     If zb1 = 1 Then
-                        tm_ = promedio_dd
-                        tm_45 = desv_dd
+                        mean_day = mean_first
+                        sd_day = sd_first
                     Else
-                        tm_ = promedio_dp
-                        tm_45 = desv_pd
+                        mean_day = mean_last
+                        sd_day = sd_last
                     End If
                     'Paso 2: Seleccion de intervalo
-                    li = tm_ - 2 * tm_45
-                    Dim ls As Single = tm_ + 2 * tm_45
+                    li = mean_day - 2 * sd_day
+                    Dim ls As Single = mean_day + 2 * sd_day
                     inc = (ls - li) / nclases
 
                     zj = 0
                     ' A Single step can reach ls after rounding and run an eleventh pass; the zj
                     ' check keeps only ten classes.
-                    For zorro As Single = li To ls Step inc
+                    For class_start As Single = li To ls Step inc
                         zj = zj + 1
 
                         If zj <= nclases Then
-                            ' normal_01 returns the standard normal CDF, so aa1 is the share of
+                            ' normal_01 returns the standard normal CDF, so cdf is the share of
                             ' frosted seasons whose date falls before this class centre.
-                            Call normal_01((zorro + inc / 2 - tm_) / tm_45, aa1)
+                            Call normal_01((class_start + inc / 2 - mean_day) / sd_day, cdf)
 
                             ' Season position 1 is day dlf, so adding dlf - 1 turns a position back
                             ' into a day of year. Past 365 it wraps and anioz marks the following
                             ' year. Example with dlf 235: centre 150 gives 384, i.e. day 19 of the
                             ' next year.
-                            zernd = Int(zorro + inc / 2 + dlf - 1)
+                            centre_doy = Int(class_start + inc / 2 + dlf - 1)
 
-                            If zernd > 365 Then
-                                zernd = zernd - 365
+                            If centre_doy > 365 Then
+                                centre_doy = centre_doy - 365
                                 anioz(zb1, zj) = 1
                             Else
                                 anioz(zb1, zj) = 0
                             End If
-                            zfff(zb1, zj) = zernd
+                            class_doy(zb1, zj) = centre_doy
 
-                            doy = zernd
-
-                            diames(doy, zdd, zmm)
+                            diames(centre_doy, zdd, zmm)
                             mesz(zb1, zj) = zmm
                             zfecha(zb1, zj) = zdd
                             ' For the first frost the probability is that it has already occurred
                             ' by the date; for the last frost it is that frost still occurs after
                             ' it.
                             If zb1 = 1 Then
-                                p_balance = aa1
+                                p_frost = cdf
                             Else
-                                p_balance = 1 - aa1
+                                p_frost = 1 - cdf
                             End If
 
 
                             ' Scaled by the share of seasons with any frost. Example: 15 of 20
-                            ' seasons frosted and aa1 = 0.5 give 37.5 %.
-                            fdd_med(zb1, zj) = p_balance * ap / cont * 100
+                            ' seasons frosted and cdf = 0.5 give 37.5 %.
+                            class_pct(zb1, zj) = p_frost * n_first / cont * 100
 
                         End If
-                    Next zorro
+                    Next class_start
                 Next
 
-                pc90 = promedio_dd + 233
-                If pc90 > 365 Then
-                    pc90 = pc90 - 365
+                mean_first_doy = mean_first + 233
+                If mean_first_doy > 365 Then
+                    mean_first_doy = mean_first_doy - 365
                 End If
 
-                pc50 = promedio_dp + 233
-                If pc50 > 365 Then
-                    pc50 = pc50 - 365
+                mean_last_doy = mean_last + 233
+                If mean_last_doy > 365 Then
+                    mean_last_doy = mean_last_doy - 365
                 End If
 
-                doy = pc90
-                diames(doy, zdd, zmm)
+                diames(mean_first_doy, zdd, zmm)
 
-                doy = pc50
-                diames(doy, zdd, zmm)
+                diames(mean_last_doy, zdd, zmm)
 
             Else
 
-                pc90 = 0
-                desv_dd = 0
-                pc50 = 0
-                desv_pd = 0
+                mean_first_doy = 0
+                sd_first = 0
+                mean_last_doy = 0
+                sd_last = 0
 
                 For zb1 = 1 To 2
                     For zj = 1 To 10
-                        zfff(zb1, zj) = 0
-                        fdd_med(zb1, zj) = 0
+                        class_doy(zb1, zj) = 0
+                        class_pct(zb1, zj) = 0
                         mesz(zb1, zj) = 0
                         fecha(zq, zb1, zj) = Nothing
                     Next
@@ -560,8 +555,8 @@ Module Module1
             For zj = 1 To 10
                 yr1 = 2000 + anioz(1, zj)
                 yr2 = 2000 + anioz(2, zj)
-                xz(zq, 1, zj) = Val(Str(fdd_med(1, zj)))
-                xz(zq, 2, zj) = Val(Str(fdd_med(2, zj)))
+                frost_pct(zq, 1, zj) = class_pct(1, zj)
+                frost_pct(zq, 2, zj) = class_pct(2, zj)
                 If mesz(1, zj) <> 0 And Not zfecha(1, zj) = 0 Then
                     fecha_str = Trim(Str(mesz(1, zj))) + "/" + Trim(Str(zfecha(1, zj))) + "/" + Str(yr1)
                     fecha(zq, 1, zj) = Date.Parse(fecha_str, CultureInfo.InvariantCulture)
@@ -577,8 +572,8 @@ Module Module1
         ' Moment fit of a Gumbel law for minima: scale = SD / 1.283 (about pi / sqrt 6) and
         ' location = mean + 0.577 × scale, where 0.577 is Euler's constant. Example: mean -6 and
         ' SD 2.566 give scale 2 and location -4.85.
-        sdpcd90 = assmin / 1.283
-        cpml90 = asmin + 0.577 * sdpcd90
+        gumbel_scale = sd_tmin / 1.283
+        gumbel_location = mean_tmin + 0.577 * gumbel_scale
 
         nrisk = 0
         For tmn = -30 To 0
@@ -587,19 +582,17 @@ Module Module1
             For pcam As Integer = 10 To 30 Step 10
                 p = p + 1
 
-                ' Gumbel law for annual minima: exp(-exp((t - cpml90) / sdpcd90)) is the chance
-                ' that one season stays above t. Raising it to pcam and subtracting from 1 gives
-                ' the chance that at least one of pcam seasons (10, 20 or 30) falls to t or below.
-                f(p) = 1 - (Math.Exp(-Math.Exp((tmn - cpml90) / sdpcd90))) ^ pcam
-
-                zrisk(nrisk, p) = f(p)
+                ' Gumbel law for annual minima: exp(-exp((t - gumbel_location) / gumbel_scale)) is
+                ' the chance that one season stays above t. Raising it to pcam and subtracting
+                ' from 1 gives the chance that at least one of pcam seasons (10, 20 or 30) falls to
+                ' t or below.
+                zrisk(nrisk, p) = 1 - (Math.Exp(-Math.Exp((tmn - gumbel_location) / gumbel_scale))) ^ pcam
             Next pcam
         Next
 
-        For dpt1 As Integer = 1 To 52
+        For wk As Integer = 1 To 52
             ' Central day of each 7-day week: 4, 11, ..., 361.
-            doy = 4 + (dpt1 - 1) * 7
-            zdoy(dpt1) = doy
+            zdoy(wk) = 4 + (wk - 1) * 7
         Next
 
         name_csv = work_dir + "\" + My.Forms.Form1.selected_station
@@ -620,7 +613,7 @@ Module Module1
 
                 ' Ten rows, one per class. Each threshold gives the first-frost date and percent,
                 ' then the last-frost date and percent.
-                sv.WriteLine(fecha(1, 1, cont33) + "," + Str(Math.Round(xz(1, 1, cont33))) + "," + fecha(1, 2, cont33) + "," + Str(Math.Round(xz(1, 2, cont33))) + "," + fecha(2, 1, cont33) + "," + Str(Math.Round(xz(2, 1, cont33))) + "," + fecha(2, 2, cont33) + "," + Str(Math.Round(xz(2, 2, cont33))) + "," + fecha(3, 1, cont33) + "," + Str(Math.Round(xz(3, 1, cont33))) + "," + fecha(3, 2, cont33) + "," + Str(Math.Round(xz(3, 2, cont33))))
+                sv.WriteLine(fecha(1, 1, cont33) + "," + Str(Math.Round(frost_pct(1, 1, cont33))) + "," + fecha(1, 2, cont33) + "," + Str(Math.Round(frost_pct(1, 2, cont33))) + "," + fecha(2, 1, cont33) + "," + Str(Math.Round(frost_pct(2, 1, cont33))) + "," + fecha(2, 2, cont33) + "," + Str(Math.Round(frost_pct(2, 2, cont33))) + "," + fecha(3, 1, cont33) + "," + Str(Math.Round(frost_pct(3, 1, cont33))) + "," + fecha(3, 2, cont33) + "," + Str(Math.Round(frost_pct(3, 2, cont33))))
 
             Next
         End Using
