@@ -675,7 +675,7 @@ Module Module1
         u5 = 1.3302745
         u6 = 0.2316419
         t = 1 / (1 + u6 * Math.Abs(XV))
-        z = 1 / (Math.Sqrt(2 * 3.1416)) * Math.Exp(-XV ^ 2 / 2)
+        z = 1 / (Math.Sqrt(2 * PI)) * Math.Exp(-XV ^ 2 / 2)
         p = (u1 * t + u2 * t ^ 2 + u3 * t ^ 3 + u4 * t ^ 4 + u5 * t ^ 5) * z
 
         ' The polynomial gives the upper tail for |XV|; reflecting it for negative XV keeps FDD
@@ -804,14 +804,14 @@ Module Module1
     Function RS_EXTRA(ByVal latitude_deg As Single, ByVal day As Integer) As Single
         'Returns: Extraterrestrial Radiation, in MJ/m2 dia, to the indicated day
         '------------------------------------------------------------------------
-        Dim DX, lat_rad, angle_sol, declinacion, Ra_kj, Ra_wh, omega, i As Single
-        Dim ang_ex_day, tan_man As Single
+        Dim DX, lat_rad, cos_zenith, declinacion, Ra_w, Ra_j, omega, i As Single
+        Dim ang_ex_day, zenith As Single
 
         'Parameters: latitude (grados decimales), dia (1 a 365)
         DX = 0.5 '1/2 hora, (desplazamiento).
         declinacion = declination(latitude_deg, day) 'declinación solar
         lat_rad = latitude_deg * PI / 180 ' En radianes
-        Ra_wh = 0
+        Ra_j = 0
         ang_ex_day = 360.0 * day * PI / (365 * 180)
 
         For i = (DX / 2) To (24 - DX / 2) Step DX
@@ -822,24 +822,23 @@ Module Module1
             '-----------
             'ángulo_solar
             '-----------
-            angle_sol = Sin(lat_rad) * Sin(declinacion) + Cos(lat_rad) * Cos(declinacion) * Cos(omega)
-            ' angle_sol is the cosine of the zenith angle. atan of sqrt(1 - s²)/s gives the zenith
-            ' angle when s > 0 and a negative value below the horizon, which the test drops.
-            tan_man = CSng(Sqrt(1 - angle_sol ^ 2)) / angle_sol
-            tan_man = Atan(tan_man)
+            cos_zenith = Sin(lat_rad) * Sin(declinacion) + Cos(lat_rad) * Cos(declinacion) * Cos(omega)
+            ' atan of sqrt(1 - s²)/s gives the zenith angle when s > 0 and a negative value below
+            ' the horizon, which the test drops.
+            zenith = Atan(Sqrt(1 - cos_zenith ^ 2) / cos_zenith)
 
-            If tan_man > 0 Then
+            If zenith > 0 Then
 
                 '------------
                 'Extraterrestrial Radiation.
                 '------------
-                Ra_kj = 1370 * (1 + 0.033 * Cos(ang_ex_day)) * Cos(tan_man)
+                Ra_w = 1370 * (1 + 0.033 * Cos(ang_ex_day)) * Cos(zenith)
                 ' Irradiance in W/m2 times 1800 s adds J/m2 for the step; the division below gives
                 ' MJ/m2.
-                Ra_wh = Ra_wh + Ra_kj * 3600.0 * DX 'Wh/m2.
+                Ra_j = Ra_j + Ra_w * 3600.0 * DX 'J/m2.
             End If
         Next
-        RS_EXTRA = Ra_wh / 1000000.0
+        RS_EXTRA = Ra_j / 1000000.0
 
 
     End Function
@@ -916,30 +915,30 @@ Module Module1
 
 
     ''' <summary>
-    ''' Sorts list(MIN) to list(max) ascending. The array is passed ByVal, but that copies only the
+    ''' Sorts list(low) to list(high) ascending. The array is passed ByVal, but that copies only the
     ''' reference, so the caller's array is sorted.
     ''' </summary>
-    Sub Selectionsort(ByVal list() As Single, ByVal MIN As Integer, ByVal max As Integer)
+    Sub Selectionsort(ByVal list() As Single, ByVal low As Integer, ByVal high As Integer)
         'Algoritmo de ordenamiento de selección
         ' ---------------------------------
 
-        Dim values As Single
+        Dim smallest As Single
         Dim x As Integer
 
 
-        For i As Integer = MIN To max - 1
-            values = list(i)
+        For i As Integer = low To high - 1
+            smallest = list(i)
             x = i
 
-            For j As Integer = i + 1 To max
-                If list(j) < values Then
-                    values = list(j)
+            For j As Integer = i + 1 To high
+                If list(j) < smallest Then
+                    smallest = list(j)
                     x = j
                 End If
             Next
 
             list(x) = list(i)
-            list(i) = values
+            list(i) = smallest
         Next
     End Sub
 
