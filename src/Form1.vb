@@ -5,7 +5,7 @@ Public Class Form1
     ''' </summary>
     Public outfile_climagen, infile_climagen2, selected_station As String
     ''' <summary>
-    ''' Report headings that copy_csv writes; only 36 to 41 are used.
+    ''' Report headings that write_csv writes; only 36 to 41 are used.
     ''' </summary>
     Public vs(41) As String
 

@@ -134,7 +134,7 @@ Module Module1
         ' the current directory.
         weather_dssat = nomfilein & year_2d & n_years & ".WTH"
 
-        read_weather_dt(nomfilein, file_in, weather_dssat, latitude_deg, longi)
+        write_dssat_weather(nomfilein, file_in, weather_dssat, latitude_deg, longi)
 
         Using sr As New StreamReader(file_in)
             linea = sr.ReadLine()
@@ -596,12 +596,12 @@ Module Module1
         Next
 
         name_csv = work_dir + "\" + My.Forms.Form1.selected_station
-        copy_csv(name_csv)
+        write_csv(name_csv)
 
     End Sub
 
-    Sub copy_csv(ByVal name_csv As String)
-        Dim cont33, zdoy2 As Integer
+    Sub write_csv(ByVal name_csv As String)
+        Dim row As Integer
 
         Using sv As New StreamWriter(name_csv + "_frostout.csv")
             sv.WriteLine(My.Forms.Form1.vs(41))
@@ -609,11 +609,11 @@ Module Module1
             sv.WriteLine(My.Forms.Form1.vs(36))
             sv.WriteLine(My.Forms.Form1.vs(37))
             sv.WriteLine(My.Forms.Form1.vs(38))
-            For cont33 = 1 To 10
+            For row = 1 To 10
 
                 ' Ten rows, one per class. Each threshold gives the first-frost date and percent,
                 ' then the last-frost date and percent.
-                sv.WriteLine(fecha(1, 1, cont33) + "," + Str(Math.Round(frost_pct(1, 1, cont33))) + "," + fecha(1, 2, cont33) + "," + Str(Math.Round(frost_pct(1, 2, cont33))) + "," + fecha(2, 1, cont33) + "," + Str(Math.Round(frost_pct(2, 1, cont33))) + "," + fecha(2, 2, cont33) + "," + Str(Math.Round(frost_pct(2, 2, cont33))) + "," + fecha(3, 1, cont33) + "," + Str(Math.Round(frost_pct(3, 1, cont33))) + "," + fecha(3, 2, cont33) + "," + Str(Math.Round(frost_pct(3, 2, cont33))))
+                sv.WriteLine(fecha(1, 1, row) + "," + Str(Math.Round(frost_pct(1, 1, row))) + "," + fecha(1, 2, row) + "," + Str(Math.Round(frost_pct(1, 2, row))) + "," + fecha(2, 1, row) + "," + Str(Math.Round(frost_pct(2, 1, row))) + "," + fecha(2, 2, row) + "," + Str(Math.Round(frost_pct(2, 2, row))) + "," + fecha(3, 1, row) + "," + Str(Math.Round(frost_pct(3, 1, row))) + "," + fecha(3, 2, row) + "," + Str(Math.Round(frost_pct(3, 2, row))))
 
             Next
         End Using
@@ -624,18 +624,17 @@ Module Module1
             sp.WriteLine("")
             sp.WriteLine("Tmin, 10, 20, 30")
 
-            For cont33 = 1 To 31
+            For row = 1 To 31
                 ' Row labels run from -30 to 0 °C, matching the loop that filled zrisk.
-                sp.WriteLine(Str(-31 + cont33) + "," + Str(Math.Round(zrisk(cont33, 1) * 100)) + "," + Str(Math.Round(zrisk(cont33, 2) * 100)) + "," + Str(Math.Round(zrisk(cont33, 3) * 100)))
+                sp.WriteLine(Str(-31 + row) + "," + Str(Math.Round(zrisk(row, 1) * 100)) + "," + Str(Math.Round(zrisk(row, 2) * 100)) + "," + Str(Math.Round(zrisk(row, 3) * 100)))
             Next
         End Using
 
         Using se As New StreamWriter(name_csv + "_et0.csv")
             se.WriteLine("DOY, ETo avg (mm/d), ETo SD (mm/d)")
-            For cont33 = 1 To 52
+            For row = 1 To 52
 
-                zdoy2 = 4 + (cont33 - 1) * 7
-                se.WriteLine(Str(zdoy2) + "," + Str(Math.Round(et0_med(cont33), 2)) + "," + Str(Math.Round(sd_et0(cont33), 2)))
+                se.WriteLine(Str(zdoy(row)) + "," + Str(Math.Round(et0_med(row), 2)) + "," + Str(Math.Round(sd_et0(row), 2)))
             Next
         End Using
 
@@ -644,18 +643,16 @@ Module Module1
             st.WriteLine("")
             st.WriteLine("DOY, 10%,20%,30%,40%,50%,60%,70%,80%,90%")
 
-            For cont33 = 1 To 52
-                zdoy2 = 4 + (cont33 - 1) * 7
-                st.WriteLine(Str(zdoy2) + "," + Str(Math.Round(pre_week(cont33, 1))) + "," + Str(Math.Round(pre_week(cont33, 2))) + "," + Str(Math.Round(pre_week(cont33, 3))) + "," + Str(Math.Round(pre_week(cont33, 4))) + "," + Str(Math.Round(pre_week(cont33, 5))) + "," + Str(Math.Round(pre_week(cont33, 6))) + "," + Str(Math.Round(pre_week(cont33, 7))) + "," + Str(Math.Round(pre_week(cont33, 8))) + "," + Str(Math.Round(pre_week(cont33, 9))))
+            For row = 1 To 52
+                st.WriteLine(Str(zdoy(row)) + "," + Str(Math.Round(pre_week(row, 1))) + "," + Str(Math.Round(pre_week(row, 2))) + "," + Str(Math.Round(pre_week(row, 3))) + "," + Str(Math.Round(pre_week(row, 4))) + "," + Str(Math.Round(pre_week(row, 5))) + "," + Str(Math.Round(pre_week(row, 6))) + "," + Str(Math.Round(pre_week(row, 7))) + "," + Str(Math.Round(pre_week(row, 8))) + "," + Str(Math.Round(pre_week(row, 9))))
             Next
         End Using
 
 
         Using st As New StreamWriter(name_csv + "_t_avg.csv")
             st.WriteLine("DOY, T avg (C), T SD (C)")
-            For cont33 = 1 To 52
-                zdoy2 = 4 + (cont33 - 1) * 7
-                st.WriteLine(Str(zdoy2) + "," + Str(Math.Round(tem_med(cont33), 2)) + "," + Str(Math.Round(sd_tem(cont33), 2)))
+            For row = 1 To 52
+                st.WriteLine(Str(zdoy(row)) + "," + Str(Math.Round(tem_med(row), 2)) + "," + Str(Math.Round(sd_tem(row), 2)))
             Next
         End Using
 
@@ -946,14 +943,12 @@ Module Module1
     ''' Writes a DSSAT weather file: a site line, then one fixed-width line per input record in
     ''' input order.
     ''' </summary>
-    Sub read_weather_dt(ByVal name_loc As String, ByVal weather_file As String, ByVal weather_dssat As String, ByVal lat As Single, ByVal longi As Single)
+    Sub write_dssat_weather(ByVal name_loc As String, ByVal weather_file As String, ByVal weather_dssat As String, ByVal lat As Single, ByVal longi As Single)
         Dim buff_dia, dia_year_str As String
         Dim year_, dia_year As Integer
         'dia_v stores parsed values of climate
         Dim dia_v(6) As Single
-        Dim cont_day As Integer
         Dim llfecha As Date
-        Dim arr_fecha_input(90000) As Date
 
 
         Using st As New StreamReader(weather_file)
@@ -1006,14 +1001,12 @@ Module Module1
 
                     Dim espacios() As String = linea.Split(",")
 
-                    cont_day = cont_day + 1
                     If My.Forms.Form1.date_format_us_cb.Checked = True Then
                         llfecha = Date.ParseExact(Trim(espacios(0)), "MM/dd/yyyy", CultureInfo.InvariantCulture)
                     Else
                         llfecha = Date.ParseExact(Trim(espacios(0)), "dd/MM/yyyy", CultureInfo.InvariantCulture)
                     End If
 
-                    arr_fecha_input(cont_day) = llfecha
                     For k As Integer = 1 To 6
                         dia_v(k) = Val(espacios(k))
                     Next
@@ -1024,7 +1017,7 @@ Module Module1
                     ' Day of year padded to three digits, so 5 January 1995 becomes 1995005.
                     buff_dia = Trim(Str(dia_year))
                     If Len(buff_dia) = 3 Then
-                        dia_year_str = Trim(Str(dia_year))
+                        dia_year_str = buff_dia
                     ElseIf Len(buff_dia) = 2 Then
                         dia_year_str = "0" + buff_dia
                     Else
@@ -1032,10 +1025,9 @@ Module Module1
                     End If
 
                     Dim srad, tmax, rain, tmin, wind As String
-                    Dim a_space As String
+                    Dim dewp As String
 
                     Dim tmax_, tmin_, rain_, srad_, wind_ As String
-                    srad = Trim(Str(Math.Round(dia_v(1), 1)))
 
                     If dia_v(1) >= 10 Then
                         srad_ = dia_v(1).ToString("00.0", CultureInfo.InvariantCulture)
@@ -1078,7 +1070,7 @@ Module Module1
 
                     ' Pads srad, tmax, tmin, rain and dewpoint to six characters each. Example:
                     ' 9.5 gets three spaces and -12.3 one.
-                    a_space = "   "
+                    dewp = "   "
                     If srad_.Length = 4 Then
                         srad = "  "
                     Else
@@ -1113,16 +1105,16 @@ Module Module1
                         rain = "   "
                     End If
 
-                    Dim tt As String
-                    tt = dia_v(6).ToString("0.0", CultureInfo.InvariantCulture)
-                    If tt.Length = 5 Then
-                        a_space = " "
-                    ElseIf tt.Length = 4 Then
-                        a_space = "  "
+                    Dim dewp_ As String
+                    dewp_ = dia_v(6).ToString("0.0", CultureInfo.InvariantCulture)
+                    If dewp_.Length = 5 Then
+                        dewp = " "
+                    ElseIf dewp_.Length = 4 Then
+                        dewp = "  "
                     End If
 
                     ' DEWP takes dia_v(6) and WIND dia_v(5), matching the header order.
-                    sw.WriteLine(Trim(Str(year_)) + dia_year_str + srad + srad_ + tmax + tmax_ + tmin + tmin_ + rain + rain_ + a_space + tt + wind + wind_)
+                    sw.WriteLine(Trim(Str(year_)) + dia_year_str + srad + srad_ + tmax + tmax_ + tmin + tmin_ + rain + rain_ + dewp + dewp_ + wind + wind_)
 
 
                 Loop
