@@ -30,13 +30,13 @@ Module Module1
     Sub Main()
 
         Dim doy, tmn, tmx, wind, vapour_pressure, rs_, eto, et0_sum, tem_sum, rain_sum As Single
-        Dim rm1(90, 366, 20) As Single
-        ' Slots 1..10 of rm1 re-ordered by season day, starting at dlf.
-        Dim rm2(90, 366, 10) As Single
+        Dim daily(90, 366, 20) As Single
+        ' Slots 1..10 of daily re-ordered by season day, starting at dlf.
+        Dim daily_season(90, 366, 10) As Single
         Dim first_frost(90) As Single
         Dim last_frost(90) As Single
         Dim mean_first, mean_last, sd_first, sd_last As Single
-        Dim et0b(90, 52) As Single
+        Dim et0_week(90, 52) As Single
         Dim promedio(52) As Single
         Dim desviacion(52) As Single
         Dim n_first, n_last As Single
@@ -44,15 +44,15 @@ Module Module1
         Dim class_doy(2, 10) As Single
         Dim mean_day, sd_day, mean_first_doy, mean_last_doy, mean_tmin, sd_tmin As Single
         Dim gumbel_scale, gumbel_location As Single
-        Dim zfecha(2, 10) As Single
+        Dim class_day(2, 10) As Single
         Dim tlim_min(3) As Single
         Dim tlim_max(3) As Single
         Dim sum_first, sum_last, sum_first2, sum_last2, li, inc, cdf, p_frost, sum_tmin, sum_tmin2 As Single
         Dim tmin_season(100) As Single
         Dim work_dir, file_in, linea, file_station As String
         Dim last_year, first_year, zo, long_lines, dlf, days_year, zj, zdd, dlf1, zq, z As Integer
-        Dim mesz(2, 10) As Integer
-        Dim anioz(2, 10) As Integer
+        Dim class_month(2, 10) As Integer
+        Dim class_year(2, 10) As Integer
         Dim cont, zb1, nclases, centre_doy, zmm, p, n_days As Integer
         Dim cont_et0(52) As Integer
         Dim nrisk As Integer
@@ -60,13 +60,13 @@ Module Module1
         Dim yr1, yr2 As Integer
         Dim zm As Integer
         Dim rain_week(90, 52) As Single
-        Dim rma(90, 12) As Single
+        Dim rain_month(90, 12) As Single
         Dim promedio_tem(52) As Single
         Dim desviacion_tem(52) As Single
-        Dim tmab(100, 52) As Single
+        Dim tem_week(100, 52) As Single
         Dim longi As Single
-        Dim fecha1 As Date
-        Dim weather_dssat, nomfilein As String
+        Dim record_date As Date
+        Dim weather_dssat, name_loc As String
 
         work_dir = CurDir()
         file_in = My.Forms.Form1.outfile_climagen
@@ -78,8 +78,8 @@ Module Module1
         tlim_min(3) = -90 : tlim_max(3) = -4
 
 
-        Dim strf = File.ReadAllText(file_in)
-        Dim lines_ = strf.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
+        Dim weather_text = File.ReadAllText(file_in)
+        Dim lines_ = weather_text.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
 
         long_lines = lines_.Length - 1
         linea = lines_(1)
@@ -114,10 +114,10 @@ Module Module1
         Using strd As New StreamReader(file_station)
             linea = strd.ReadLine()
             linea = strd.ReadLine()
-            Dim espacio1() As String = linea.Split(",")
-            latitude_deg = Val(espacio1(0))
-            longi = Val(espacio1(1))
-            altitude = Val(espacio1(2))
+            Dim station_fields() As String = linea.Split(",")
+            latitude_deg = Val(station_fields(0))
+            longi = Val(station_fields(1))
+            altitude = Val(station_fields(2))
         End Using
 
         Dim year_2d As String
@@ -128,51 +128,51 @@ Module Module1
         n_years = Trim(Str(cont))
 
         Dim file_name As String = GetFileName(file_in)
-        nomfilein = file_name.Substring(0, 4)
+        name_loc = file_name.Substring(0, 4)
 
         ' Example: input file ABCD..., first year 1995 and 12 years give ABCD9512.WTH, written in
         ' the current directory.
-        weather_dssat = nomfilein & year_2d & n_years & ".WTH"
+        weather_dssat = name_loc & year_2d & n_years & ".WTH"
 
-        write_dssat_weather(nomfilein, file_in, weather_dssat, latitude_deg, longi)
+        write_dssat_weather(name_loc, file_in, weather_dssat, latitude_deg, longi)
 
         Using sr As New StreamReader(file_in)
             linea = sr.ReadLine()
             linea = sr.ReadLine()
 
             Do While Not linea Is Nothing
-                Dim espaciosf() As String = linea.Split(",")
+                Dim fields() As String = linea.Split(",")
                 long_lines = long_lines + 1
 
 
                 If My.Forms.Form1.date_format_us_cb.Checked = True Then
-                    fecha1 = Date.ParseExact(espaciosf(0), "MM/dd/yyyy", CultureInfo.InvariantCulture)
+                    record_date = Date.ParseExact(fields(0), "MM/dd/yyyy", CultureInfo.InvariantCulture)
                 Else
-                    fecha1 = Date.ParseExact(espaciosf(0), "dd/MM/yyyy", CultureInfo.InvariantCulture)
+                    record_date = Date.ParseExact(fields(0), "dd/MM/yyyy", CultureInfo.InvariantCulture)
                 End If
 
-                zo = fecha1.Year
-                doy = fecha1.DayOfYear
+                zo = record_date.Year
+                doy = record_date.DayOfYear
 
-                ' Year offset starting at 1; rm1 holds at most 90 years.
+                ' Year offset starting at 1; daily holds at most 90 years.
                 zo = zo - first_year + 1
-                ' rm1 slots: 1 wind (u2), 4 solar radiation, 5 rain, 6 dewpoint (°C), 7 tmax, 8
+                ' daily slots: 1 wind (u2), 4 solar radiation, 5 rain, 6 dewpoint (°C), 7 tmax, 8
                 ' tmin, 10 ET0, 11 mean temperature. ET0 takes the vapour pressure at the dewpoint.
-                rm1(zo, doy, 1) = Val(espaciosf(5))
-                wind = rm1(zo, doy, 1)
-                rm1(zo, doy, 4) = Val(espaciosf(1))
-                rs_ = rm1(zo, doy, 4)
-                rm1(zo, doy, 5) = Val(espaciosf(4))
-                rm1(zo, doy, 6) = Val(espaciosf(6))
-                vapour_pressure = es(Val(espaciosf(6)))
-                rm1(zo, doy, 7) = Val(espaciosf(2))
-                tmx = rm1(zo, doy, 7)
-                rm1(zo, doy, 8) = Val(espaciosf(3))
-                tmn = rm1(zo, doy, 8)
+                daily(zo, doy, 1) = Val(fields(5))
+                wind = daily(zo, doy, 1)
+                daily(zo, doy, 4) = Val(fields(1))
+                rs_ = daily(zo, doy, 4)
+                daily(zo, doy, 5) = Val(fields(4))
+                daily(zo, doy, 6) = Val(fields(6))
+                vapour_pressure = es(Val(fields(6)))
+                daily(zo, doy, 7) = Val(fields(2))
+                tmx = daily(zo, doy, 7)
+                daily(zo, doy, 8) = Val(fields(3))
+                tmn = daily(zo, doy, 8)
 
                 ET0_PM_FAO(doy, tmx, tmn, rs_, wind, vapour_pressure, eto)
-                rm1(zo, doy, 10) = eto
-                rm1(zo, doy, 11) = .5 * (tmx + tmn)
+                daily(zo, doy, 10) = eto
+                daily(zo, doy, 11) = .5 * (tmx + tmn)
                 linea = sr.ReadLine()
             Loop
         End Using
@@ -197,21 +197,21 @@ Module Module1
 
                     doy = doy + 1
 
-                    rain_sum = rain_sum + rm1(zo, doy, 5)
+                    rain_sum = rain_sum + daily(zo, doy, 5)
 
                     ' Only days with positive ET0 count toward the weekly means, so days never
                     ' read (left at 0) drop out. Rain is summed over all seven days.
-                    If rm1(zo, doy, 10) > 0 Then
-                        et0_sum = et0_sum + rm1(zo, doy, 10)
-                        tem_sum = tem_sum + rm1(zo, doy, 11)
+                    If daily(zo, doy, 10) > 0 Then
+                        et0_sum = et0_sum + daily(zo, doy, 10)
+                        tem_sum = tem_sum + daily(zo, doy, 11)
                         n_days = n_days + 1
                     End If
 
                 Next
 
                 If n_days > 0 Then
-                    et0b(zo, j) = et0_sum / n_days 'promedio 7 días
-                    tmab(zo, j) = tem_sum / n_days 'promedio 7 días
+                    et0_week(zo, j) = et0_sum / n_days 'promedio 7 días
+                    tem_week(zo, j) = tem_sum / n_days 'promedio 7 días
                 End If
 
                 rain_week(zo, j) = rain_sum
@@ -237,10 +237,10 @@ Module Module1
 
                 For p = 1 To ndm(zm)
                     doy = doy + 1
-                    rain_sum = rain_sum + rm1(zo, doy, 5)
+                    rain_sum = rain_sum + daily(zo, doy, 5)
                 Next
 
-                rma(zo, zm) = rain_sum / ndm(zm)
+                rain_month(zo, zm) = rain_sum / ndm(zm)
 
             Next
 
@@ -252,10 +252,10 @@ Module Module1
 
             For jt As Integer = 1 To 52
                 ' Weeks that had no day with positive ET0 are skipped, as for the ET0 statistics.
-                If et0b(zo, jt) > 0 Then
+                If et0_week(zo, jt) > 0 Then
                     cont_tem(jt) = cont_tem(jt) + 1
-                    promedio_tem(jt) = promedio_tem(jt) + tmab(zo, jt)
-                    desviacion_tem(jt) = desviacion_tem(jt) + (tmab(zo, jt)) ^ 2
+                    promedio_tem(jt) = promedio_tem(jt) + tem_week(zo, jt)
+                    desviacion_tem(jt) = desviacion_tem(jt) + (tem_week(zo, jt)) ^ 2
                 End If
 
             Next
@@ -267,10 +267,10 @@ Module Module1
             zo = z - first_year + 1
 
             For jt As Integer = 1 To 52
-                If et0b(zo, jt) > 0 Then
+                If et0_week(zo, jt) > 0 Then
                     cont_et0(jt) = cont_et0(jt) + 1
-                    promedio(jt) = promedio(jt) + et0b(zo, jt)
-                    desviacion(jt) = desviacion(jt) + (et0b(zo, jt)) ^ 2
+                    promedio(jt) = promedio(jt) + et0_week(zo, jt)
+                    desviacion(jt) = desviacion(jt) + (et0_week(zo, jt)) ^ 2
                 End If
 
             Next
@@ -346,7 +346,7 @@ Module Module1
             For zdd = dlf To days_year
                 zj = zj + 1
                 For zm = 1 To 10
-                    rm2(zo, zj, zm) = rm1(zo, zdd, zm)
+                    daily_season(zo, zj, zm) = daily(zo, zdd, zm)
                 Next
 
             Next
@@ -356,7 +356,7 @@ Module Module1
                 zj = zj + 1
                 For zm = 1 To 10
 
-                    rm2(zo, zj, zm) = rm1(zo + 1, zdd, zm)
+                    daily_season(zo, zj, zm) = daily(zo + 1, zdd, zm)
 
                 Next
             Next
@@ -389,7 +389,7 @@ Module Module1
                 ' thresholds are tmin at or below 0, -2 and -4 °C. Days with no record hold 0 and
                 ' so meet the 0 °C threshold.
                 For zj = 1 To days_year
-                    tmn = rm2(zo, zj, 8)
+                    tmn = daily_season(zo, zj, 8)
                     If tmn >= tlim_min(zq) And tmn <= tlim_max(zq) Then
                         first_frost(zo) = zj
                         Exit For
@@ -397,7 +397,7 @@ Module Module1
                 Next
 
                 For zj = days_year To 1 Step -1
-                    tmn = rm2(zo, zj, 8)
+                    tmn = daily_season(zo, zj, 8)
                     If tmn > tlim_min(zq) And tmn <= tlim_max(zq) Then
                         last_frost(zo) = zj
                         Exit For
@@ -406,7 +406,7 @@ Module Module1
 
 
                 For zj = 1 To days_year
-                    tmn = rm2(zo, zj, 8)
+                    tmn = daily_season(zo, zj, 8)
                     ' tmin_season starts at 0 and is never reset, so each season stores the smaller
                     ' of 0 and its lowest tmin. The three thresholds rescan the same data and get
                     ' the same values.
@@ -487,22 +487,22 @@ Module Module1
                             Call normal_01((class_start + inc / 2 - mean_day) / sd_day, cdf)
 
                             ' Season position 1 is day dlf, so adding dlf - 1 turns a position back
-                            ' into a day of year. Past 365 it wraps and anioz marks the following
-                            ' year. Example with dlf 235: centre 150 gives 384, i.e. day 19 of the
-                            ' next year.
+                            ' into a day of year. Past 365 it wraps and class_year marks the
+                            ' following year. Example with dlf 235: centre 150 gives 384, i.e. day 19
+                            ' of the next year.
                             centre_doy = Int(class_start + inc / 2 + dlf - 1)
 
                             If centre_doy > 365 Then
                                 centre_doy = centre_doy - 365
-                                anioz(zb1, zj) = 1
+                                class_year(zb1, zj) = 1
                             Else
-                                anioz(zb1, zj) = 0
+                                class_year(zb1, zj) = 0
                             End If
                             class_doy(zb1, zj) = centre_doy
 
                             diames(centre_doy, zdd, zmm)
-                            mesz(zb1, zj) = zmm
-                            zfecha(zb1, zj) = zdd
+                            class_month(zb1, zj) = zmm
+                            class_day(zb1, zj) = zdd
                             ' For the first frost the probability is that it has already occurred
                             ' by the date; for the last frost it is that frost still occurs after
                             ' it.
@@ -546,22 +546,22 @@ Module Module1
                     For zj = 1 To 10
                         class_doy(zb1, zj) = 0
                         class_pct(zb1, zj) = 0
-                        mesz(zb1, zj) = 0
+                        class_month(zb1, zj) = 0
                         fecha(zq, zb1, zj) = Nothing
                     Next
                 Next zb1
             End If
 
             For zj = 1 To 10
-                yr1 = 2000 + anioz(1, zj)
-                yr2 = 2000 + anioz(2, zj)
+                yr1 = 2000 + class_year(1, zj)
+                yr2 = 2000 + class_year(2, zj)
                 frost_pct(zq, 1, zj) = class_pct(1, zj)
                 frost_pct(zq, 2, zj) = class_pct(2, zj)
-                If mesz(1, zj) <> 0 And Not zfecha(1, zj) = 0 Then
-                    fecha_str = Trim(Str(mesz(1, zj))) + "/" + Trim(Str(zfecha(1, zj))) + "/" + Str(yr1)
+                If class_month(1, zj) <> 0 And Not class_day(1, zj) = 0 Then
+                    fecha_str = Trim(Str(class_month(1, zj))) + "/" + Trim(Str(class_day(1, zj))) + "/" + Str(yr1)
                     fecha(zq, 1, zj) = Date.Parse(fecha_str, CultureInfo.InvariantCulture)
-                    If mesz(2, zj) <> 0 And Not zfecha(2, zj) = 0 Then
-                        fecha_str = Trim(Str(mesz(2, zj))) + "/" + Trim(Str(zfecha(2, zj))) + "/" + Str(yr2)
+                    If class_month(2, zj) <> 0 And Not class_day(2, zj) = 0 Then
+                        fecha_str = Trim(Str(class_month(2, zj))) + "/" + Trim(Str(class_day(2, zj))) + "/" + Str(yr2)
                         fecha(zq, 2, zj) = Date.Parse(fecha_str, CultureInfo.InvariantCulture)
                     End If
                 End If
@@ -948,7 +948,7 @@ Module Module1
         Dim year_, dia_year As Integer
         'dia_v stores parsed values of climate
         Dim dia_v(6) As Single
-        Dim llfecha As Date
+        Dim record_date As Date
 
 
         Using st As New StreamReader(weather_file)
@@ -999,20 +999,20 @@ Module Module1
                 Do While Not linea Is Nothing
 
 
-                    Dim espacios() As String = linea.Split(",")
+                    Dim fields() As String = linea.Split(",")
 
                     If My.Forms.Form1.date_format_us_cb.Checked = True Then
-                        llfecha = Date.ParseExact(Trim(espacios(0)), "MM/dd/yyyy", CultureInfo.InvariantCulture)
+                        record_date = Date.ParseExact(Trim(fields(0)), "MM/dd/yyyy", CultureInfo.InvariantCulture)
                     Else
-                        llfecha = Date.ParseExact(Trim(espacios(0)), "dd/MM/yyyy", CultureInfo.InvariantCulture)
+                        record_date = Date.ParseExact(Trim(fields(0)), "dd/MM/yyyy", CultureInfo.InvariantCulture)
                     End If
 
                     For k As Integer = 1 To 6
-                        dia_v(k) = Val(espacios(k))
+                        dia_v(k) = Val(fields(k))
                     Next
                     linea = st.ReadLine()
-                    year_ = llfecha.Year
-                    dia_year = llfecha.DayOfYear
+                    year_ = record_date.Year
+                    dia_year = record_date.DayOfYear
 
                     ' Day of year padded to three digits, so 5 January 1995 becomes 1995005.
                     buff_dia = Trim(Str(dia_year))
