@@ -7,16 +7,16 @@ Public Class Form1
     ''' <summary>
     ''' Report headings that write_csv writes; only 36 to 41 are used.
     ''' </summary>
-    Public vs(41) As String
+    Public headings(41) As String
 
     Public Sub New()
         InitializeComponent()
-        vs(36) = "Tmin <= 0 °C,,,,Tmin <= -2 °C,,,,Tmin <= -4 °C,,,"
-        vs(37) = "First frost,,Last frost,,First frost,,Last frost,,First frost,,Last frost,"
-        vs(38) = "Date,%,Date,%,Date,%,Date,%,Date,%,Date,%"
-        vs(39) = "Chance (%) that Tmin falls to each value within 10, 20 and 30 seasons"
-        vs(40) = "Weekly rain (mm) at the 10 % to 90 % levels"
-        vs(41) = "First and last frost dates with their probabilities (%)"
+        headings(36) = "Tmin <= 0 °C,,,,Tmin <= -2 °C,,,,Tmin <= -4 °C,,,"
+        headings(37) = "First frost,,Last frost,,First frost,,Last frost,,First frost,,Last frost,"
+        headings(38) = "Date,%,Date,%,Date,%,Date,%,Date,%,Date,%"
+        headings(39) = "Chance (%) that Tmin falls to each value within 10, 20 and 30 seasons"
+        headings(40) = "Weekly rain (mm) at the 10 % to 90 % levels"
+        headings(41) = "First and last frost dates with their probabilities (%)"
     End Sub
 
     Private Sub browse_Click(sender As Object, e As EventArgs) Handles weather_bt.Click, station_bt.Click

@@ -604,11 +604,11 @@ Module Module1
         Dim row As Integer
 
         Using sv As New StreamWriter(name_csv + "_frostout.csv")
-            sv.WriteLine(My.Forms.Form1.vs(41))
+            sv.WriteLine(My.Forms.Form1.headings(41))
             sv.WriteLine("")
-            sv.WriteLine(My.Forms.Form1.vs(36))
-            sv.WriteLine(My.Forms.Form1.vs(37))
-            sv.WriteLine(My.Forms.Form1.vs(38))
+            sv.WriteLine(My.Forms.Form1.headings(36))
+            sv.WriteLine(My.Forms.Form1.headings(37))
+            sv.WriteLine(My.Forms.Form1.headings(38))
             For row = 1 To 10
 
                 ' Ten rows, one per class. Each threshold gives the first-frost date and percent,
@@ -620,7 +620,7 @@ Module Module1
 
 
         Using sp As New StreamWriter(name_csv + "_tmin_abs.csv")
-            sp.WriteLine(My.Forms.Form1.vs(39))
+            sp.WriteLine(My.Forms.Form1.headings(39))
             sp.WriteLine("")
             sp.WriteLine("Tmin, 10, 20, 30")
 
@@ -639,7 +639,7 @@ Module Module1
         End Using
 
         Using st As New StreamWriter(name_csv + "_pre_week.csv")
-            st.WriteLine(My.Forms.Form1.vs(40))
+            st.WriteLine(My.Forms.Form1.headings(40))
             st.WriteLine("")
             st.WriteLine("DOY, 10%,20%,30%,40%,50%,60%,70%,80%,90%")
 
