@@ -820,8 +820,8 @@ Module Module1
             'ángulo_solar
             '-----------
             cos_zenith = Sin(lat_rad) * Sin(declinacion) + Cos(lat_rad) * Cos(declinacion) * Cos(omega)
-            ' atan of sqrt(1 - s²)/s gives the zenith angle when s > 0 and a negative value below
-            ' the horizon, which the test drops.
+            ' With s = cos_zenith, atan of sqrt(1 - s²)/s gives the zenith angle when s > 0 and a
+            ' negative value below the horizon, which the test drops.
             zenith = Atan(Sqrt(1 - cos_zenith ^ 2) / cos_zenith)
 
             If zenith > 0 Then
